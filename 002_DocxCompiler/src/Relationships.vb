@@ -70,7 +70,8 @@ Class Relationships
                 hyperlinks.Add(target, id)
 
             ElseIf (nodeType = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image") Then
-                target = relation.Attributes.GetNamedItem("Target").Value
+                ' The key is the bare escaped name that InsertImage looks up, without media/.
+                target = System.Text.RegularExpressions.Regex.Replace(relation.Attributes.GetNamedItem("Target").Value, "^media/", "")
                 id = relation.Attributes.GetNamedItem("Id").Value
                 images.Add(target, id)
             End If
