@@ -78,4 +78,12 @@ namespace Microsoft.Office.Interop.Word {
     [DispId(1105), MethodImpl(MethodImplOptions.InternalCall)]
     void Quit([In, Optional, MarshalAs(UnmanagedType.Struct)] ref object SaveChanges, [In, Optional, MarshalAs(UnmanagedType.Struct)] ref object OriginalFormat, [In, Optional, MarshalAs(UnmanagedType.Struct)] ref object RouteDocument);
   }
+
+  [ComImport, Guid("0002096B-0000-0000-C000-000000000046"), TypeIdentifier]
+  public interface Document : _Document {
+  }
+
+  [ComImport, Guid("00020970-0000-0000-C000-000000000046"), TypeIdentifier]
+  public interface Application : _Application {
+  }
 }
