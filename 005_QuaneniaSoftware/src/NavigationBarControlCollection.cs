@@ -37,7 +37,7 @@ internal class NavigationBarControlCollection : Control.ControlCollection {
 		this.AddItemCore(value);
 		
 		// Add to the panes collection
-		navigationBar.Panes._addInternal(pane);
+		navigationBar.Panes.TrackPane(pane);
 		
 		// Invalidate
 		navigationBar.Invalidate(InvalidationLevels.Layout, InvalidationTypes.HitTestVisible | InvalidationTypes.Render);
@@ -75,7 +75,7 @@ internal class NavigationBarControlCollection : Control.ControlCollection {
 		this.RemoveItemCore(value);
 		
 		// Remove from the panes collection
-		navigationBar.Panes._removeInternal(pane);
+		navigationBar.Panes.UntrackPane(pane);
 		
 		// Invalidate
 		navigationBar.Invalidate(InvalidationLevels.Layout, InvalidationTypes.HitTestVisible | InvalidationTypes.Render);

@@ -11,6 +11,7 @@ using QuaneniaSoftware.Products;
 using QuaneniaSoftware.Products.UIStudio.NavigationBar;
 using QuaneniaSoftware.ComponentModel;
 using QuaneniaSoftware.WinUICore;
+using AssemblyInfo = QuaneniaSoftware.Products.UIStudio.NavigationBar.AssemblyInfo;
 
 namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
@@ -551,6 +552,20 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				// Invalidate
 				base.Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.Activation);
 			}
+		}
+
+		/// <summary>
+		/// Arranges the header and the selected pane at the top, the splitter, the bar buttons and the overflow area at the bottom.
+		/// </summary>
+		protected override void ArrangeCore() {
+			Rectangle bounds = new Rectangle(1, 1, ClientRectangle.Width - 2, ClientRectangle.Height - 2);
+			menuBarButtons.Arrange(new Rectangle(bounds.Left, bounds.Bottom - menuBarButtons.DesiredSize.Height, bounds.Width, menuBarButtons.DesiredSize.Height));
+			barButtons.Arrange(new Rectangle(bounds.Left, menuBarButtons.Bounds.Top - barButtons.DesiredSize.Height, bounds.Width, barButtons.DesiredSize.Height));
+			_overflowLogicalBarButtonContainer.Arrange(new Rectangle(bounds.Left, barButtons.Bounds.Top - _overflowLogicalBarButtonContainer.DesiredSize.Height, bounds.Width, _overflowLogicalBarButtonContainer.DesiredSize.Height));
+			_buttonsArea.Arrange(new Rectangle(bounds.Left, bounds.Top, bounds.Width, _buttonsArea.DesiredSize.Height));
+			displayRectangle = Rectangle.FromLTRB(bounds.Left, _buttonsArea.Bounds.Bottom, bounds.Right, Math.Max(_buttonsArea.Bounds.Bottom, _overflowLogicalBarButtonContainer.Bounds.Top));
+			if (selectedPane != null)
+				selectedPane.Bounds = displayRectangle;
 		}
 
 		/// <summary>

@@ -2,6 +2,7 @@ using QuaneniaSoftware.ComponentModel;
 using QuaneniaSoftware.Products;
 using QuaneniaSoftware.Products.UIStudio.NavigationBar;
 using QuaneniaSoftware.WinUICore;
+using AssemblyInfo = QuaneniaSoftware.Products.UIStudio.NavigationBar.AssemblyInfo;
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -623,6 +624,14 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		public virtual void ResetResetAllPropertiesOnSystemColorChange() {
 			this.ResetAllPropertiesOnSystemColorChange = false;
+		}
+
+		/// <summary>
+		/// Determines whether the ResetAllPropertiesOnSystemColorChange property should be serialized.
+		/// </summary>
+		/// <returns>true if the property should be serialized; otherwise, false.</returns>
+		public virtual bool ShouldSerializeResetAllPropertiesOnSystemColorChange() {
+			return (this.ResetAllPropertiesOnSystemColorChange != true);
 		}
 
 	}
