@@ -3,8 +3,8 @@ Imports System.Text.RegularExpressions
 Namespace Zalnolor.VSdocmanCmdLine
     ''' <summary>
     ''' Parses the command line described by ShowHelp. A switch is a slash and a word (or /?); the
-    ''' word after a switch is its value; the first other word is PROJECT_OR_SOLUTION. Switch names
-    ''' and operation names are compared without regard to case.
+    ''' argument after a switch other than /? is its value; the first other argument is
+    ''' PROJECT_OR_SOLUTION. Switch names and operation names are compared without regard to case.
     ''' </summary>
     Friend Class CommandLineArguments
         Private ReadOnly values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -20,7 +20,7 @@ Namespace Zalnolor.VSdocmanCmdLine
                 If IsSwitch(args(i)) Then
                     Dim name As String = args(i)
                     Dim value As String = ""
-                    If name <> "/?" AndAlso i + 1 < args.Length AndAlso Not IsSwitch(args(i + 1)) Then
+                    If name <> "/?" AndAlso i + 1 < args.Length Then
                         i += 1
                         value = args(i)
                     End If
