@@ -114,13 +114,7 @@ Namespace Zalnolor.VSdocmanCmdLine
             Return result
         End Function
 
-        ''' <summary>Extra seconds to wait after the solution is loaded (/solutionLoadedWait), 0 when absent.</summary>
-        Public ReadOnly Property SolutionLoadedWait As Integer
-            Get
-                Dim result As Integer = 0
-                Integer.TryParse(GetValue("/solutionLoadedWait", "0"), result)
-                Return result
-            End Get
-        End Property
+        ''' <summary>Extra seconds to wait after the solution is loaded; ShowHelp offers no switch for it.</summary>
+        Public ReadOnly SolutionLoadedWait As Integer = 0
     End Class
 End Namespace
