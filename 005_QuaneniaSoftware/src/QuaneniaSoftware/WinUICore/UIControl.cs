@@ -226,6 +226,7 @@ namespace QuaneniaSoftware.WinUICore {
 		private void UpdateLayout(Graphics g) {
 			if (isLayoutValid || isInLayout)
 				return;
+			Rectangle displayRectangle = DisplayRectangle;
 			isInLayout = true;
 			try {
 				desiredSize = MeasureCore(g, ClientSize);
@@ -235,6 +236,10 @@ namespace QuaneniaSoftware.WinUICore {
 			finally {
 				isInLayout = false;
 			}
+
+			// Child controls are docked in the display rectangle: lay them out again when it moves
+			if (DisplayRectangle != displayRectangle)
+				PerformLayout();
 		}
 	}
 }
