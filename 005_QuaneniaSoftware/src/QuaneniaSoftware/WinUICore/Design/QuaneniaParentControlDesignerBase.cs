@@ -8,6 +8,8 @@ namespace QuaneniaSoftware.WinUICore.Design {
 	/// The base of the designers of controls that hold other controls.
 	/// </summary>
 	public abstract class QuaneniaParentControlDesignerBase : ParentControlDesigner {
+		private IDesignerHost designerHost;
+		private ISelectionService selectionService;
 		private DesignerVerbCollection verbs;
 
 		/// <summary>
@@ -20,7 +22,7 @@ namespace QuaneniaSoftware.WinUICore.Design {
 		/// Gets the <see cref="IDesignerHost"/> of the designed component.
 		/// </summary>
 		protected IDesignerHost DesignerHost {
-			get { return (IDesignerHost)this.GetService(typeof(IDesignerHost)); }
+			get { return this.designerHost; }
 		}
 
 		/// <summary>
@@ -34,7 +36,17 @@ namespace QuaneniaSoftware.WinUICore.Design {
 		/// Gets the <see cref="ISelectionService"/> of the designer host.
 		/// </summary>
 		protected ISelectionService SelectionService {
-			get { return (ISelectionService)this.GetService(typeof(ISelectionService)); }
+			get { return this.selectionService; }
+		}
+
+		/// <summary>
+		/// Initializes the designer and keeps the services of the designer host, which stay in use after the component is destroyed.
+		/// </summary>
+		/// <param name="component">The component to design.</param>
+		public override void Initialize(IComponent component) {
+			base.Initialize(component);
+			this.designerHost = (IDesignerHost)this.GetService(typeof(IDesignerHost));
+			this.selectionService = (ISelectionService)this.GetService(typeof(ISelectionService));
 		}
 
 		/// <summary>
