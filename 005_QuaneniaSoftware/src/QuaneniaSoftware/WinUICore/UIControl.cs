@@ -96,11 +96,16 @@ namespace QuaneniaSoftware.WinUICore {
 		}
 
 		/// <summary>
-		/// Invalidates the control: the levels that include Measure or Arrange lay the elements out again before the next paint or mouse event.
+		/// Invalidates the control: the levels that include Measure or Arrange lay the elements out again, at once if the control has a window, else before the next paint or mouse event.
 		/// </summary>
 		public void Invalidate(InvalidationLevels levels, InvalidationTypes types) {
-			if (((levels & InvalidationLevels.Layout) != 0) && !isInLayout)
+			if (((levels & InvalidationLevels.Layout) != 0) && !isInLayout) {
 				isLayoutValid = false;
+
+				// A live control lays out at once, so that bounds and the display rectangle are current
+				if (IsHandleCreated)
+					PerformLayout();
+			}
 			Invalidate();
 		}
 
