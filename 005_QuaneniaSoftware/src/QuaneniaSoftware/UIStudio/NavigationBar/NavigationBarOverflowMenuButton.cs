@@ -46,7 +46,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				state |= UIElementDrawState.Hot;			
 			
 			if (((IInputElement)this).IsMouseCaptured)
-				state |= UIElementDrawState.Active;
+				state |= UIElementDrawState.Pressed;
 			
 			return state;
 		}
