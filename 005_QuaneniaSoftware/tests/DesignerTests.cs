@@ -9,7 +9,7 @@ using QuaneniaSoftware.UIStudio.NavigationBar;
 using Xunit;
 
 // The designers' jobs in a DesignSurface, with the forms designer's part (names, loading a form) done here
-public class DesignerTests {
+public class DesignerTests : IDisposable {
 
 	class Names : INameCreationService {
 		public string CreateName(IContainer container, Type type) {
@@ -37,6 +37,7 @@ public class DesignerTests {
 		public override void Dispose() { }
 	}
 
+	DesignSurface surface;
 	IDesignerHost host;
 	ISelectionService selection;
 	NavigationBar bar;
@@ -44,12 +45,14 @@ public class DesignerTests {
 	public DesignerTests() {
 		ServiceContainer services = new ServiceContainer();
 		services.AddService(typeof(INameCreationService), new Names());
-		DesignSurface surface = new DesignSurface(services);
+		surface = new DesignSurface(services);
 		surface.BeginLoad(new Loader());
 		host = (IDesignerHost)surface.GetService(typeof(IDesignerHost));
 		selection = (ISelectionService)surface.GetService(typeof(ISelectionService));
 		bar = (NavigationBar)((Form)host.RootComponent).Controls[0];
 	}
+
+	public void Dispose() { surface.Dispose(); }
 
 	ComponentDesigner Designer(object component) { return (ComponentDesigner)host.GetDesigner((IComponent)component); }
 
