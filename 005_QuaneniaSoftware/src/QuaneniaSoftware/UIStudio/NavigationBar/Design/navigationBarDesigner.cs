@@ -48,7 +48,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// Assigns an Office 2003 renderer to the control.
 		/// </summary>
 		private void OnSelectOffice2003RendererVerb(object sender, EventArgs e) {
-			TypeDescriptor.GetProperties(this.NavigationBar)[StringResolver.ShiftCharacters("ᒻᓎᓗᓍᓎᓛᓎᓛ")].SetValue(this.NavigationBar, new Office2003NavigationBarRenderer());
+			TypeDescriptor.GetProperties(this.NavigationBar)[StringShifter.ShiftCharacters("ᒻᓎᓗᓍᓎᓛᓎᓛ")].SetValue(this.NavigationBar, new Office2003NavigationBarRenderer());
 		}
 
 		/// <summary>
@@ -122,11 +122,11 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// Initializes the designer verbs.
 		/// </summary>
 		protected override void InitializeVerbs() {
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒪᓍᓍᒉᒹᓊᓗᓎ"), new EventHandler(this.OnAddPaneVerb)));
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒼᓑᓘᓠᒉᒶᓘᓛᓎᒉᒫᓞᓝᓝᓘᓗᓜ"), new EventHandler(this.OnShowMoreButtonsVerb)));
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒼᓑᓘᓠᒉᒯᓎᓠᓎᓛᒉᒫᓞᓝᓝᓘᓗᓜ"), new EventHandler(this.OnShowFewerButtonsVerb)));
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒼᓎᓕᓎᓌᓝᒉᒬᓘᓗᓝᓛᓘᓕᒖᒼᓙᓎᓌᓒᓏᓒᓌᒉᒻᓎᓗᓍᓎᓛᓎᓛ"), new EventHandler(this.OnSelectOffice2003RendererVerb)));
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒪᓍᓍᒉᒹᓊᓗᓎ"), new EventHandler(this.OnAddPaneVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒼᓑᓘᓠᒉᒶᓘᓛᓎᒉᒫᓞᓝᓝᓘᓗᓜ"), new EventHandler(this.OnShowMoreButtonsVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒼᓑᓘᓠᒉᒯᓎᓠᓎᓛᒉᒫᓞᓝᓝᓘᓗᓜ"), new EventHandler(this.OnShowFewerButtonsVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒼᓎᓕᓎᓌᓝᒉᒬᓘᓗᓝᓛᓘᓕᒖᒼᓙᓎᓌᓒᓏᓒᓌᒉᒻᓎᓗᓍᓎᓛᓎᓛ"), new EventHandler(this.OnSelectOffice2003RendererVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
 		}
 
 		/// <summary>

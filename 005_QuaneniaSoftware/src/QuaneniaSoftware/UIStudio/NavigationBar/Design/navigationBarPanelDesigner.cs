@@ -48,7 +48,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// Initializes the designer verbs.
 		/// </summary>
 		protected override void InitializeVerbs() {
-			this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
+			this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
 		}
 
 		/// <summary>

@@ -38,7 +38,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// </summary>
 		private void OnRemovePaneVerb(object sender, EventArgs e) {
 			if (this.NavigationPane.NavigationBar != null) {
-				if (MessageBox.Show(StringResolver.ShiftCharacters("ᒭᓘᒉᓢᓘᓞᒉᓠᓊᓗᓝᒉᓝᓘᒉᓛᓎᓖᓘᓟᓎᒉᓝᓑᓒᓜᒉᓙᓊᓗᓎᒨ"), StringResolver.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛ"), MessageBoxButtons.YesNo) == DialogResult.No)
+				if (MessageBox.Show(StringShifter.ShiftCharacters("ᒭᓘᒉᓢᓘᓞᒉᓠᓊᓗᓝᒉᓝᓘᒉᓛᓎᓖᓘᓟᓎᒉᓝᓑᓒᓜᒉᓙᓊᓗᓎᒨ"), StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛ"), MessageBoxButtons.YesNo) == DialogResult.No)
 					return;
 
 				NavigationBar navigationBar = this.NavigationPane.NavigationBar;
@@ -82,8 +82,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// </summary>
 		protected override void InitializeVerbs() {
 			if (this.NavigationPane.NavigationBar != null) {
-				this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒻᓎᓖᓘᓟᓎᒉᒹᓊᓗᓎ"), new EventHandler(this.OnRemovePaneVerb)));
-				this.Verbs.Add(new DesignerVerb(StringResolver.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
+				this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒻᓎᓖᓘᓟᓎᒉᒹᓊᓗᓎ"), new EventHandler(this.OnRemovePaneVerb)));
+				this.Verbs.Add(new DesignerVerb(StringShifter.ShiftCharacters("ᒪᓋᓘᓞᓝᒗᒗᒗ"), new EventHandler(this.OnAboutVerb)));
 			}
 		}
 
