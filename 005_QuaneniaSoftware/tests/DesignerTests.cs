@@ -99,6 +99,11 @@ public class DesignerTests : IDisposable {
 		Assert.NotNull(bar.Panes[3].Site);
 		Assert.Same(bar.Panes[3], bar.SelectedPane);
 
+		// The designer is told of each change of the count
+		int changed = 0;
+		((IComponentChangeService)host.GetService(typeof(IComponentChangeService))).ComponentChanged += delegate(object sender, ComponentChangedEventArgs e) {
+			if (e.Component == bar && e.Member.Name == "MaximumBarButtonCount") changed++;
+		};
 		verbs[2].Invoke();
 		verbs[2].Invoke();
 		bar.PerformLayout();
@@ -107,6 +112,30 @@ public class DesignerTests : IDisposable {
 		verbs[1].Invoke();
 		bar.PerformLayout();
 		Assert.Equal(NavigationPaneButtonLocation.Bar, bar.Panes[3].ButtonLocation);
+		Assert.Equal(3, changed);
+	}
+
+	[Fact]
+	public void OverflowMenuHasNoOptionsItemAndSelectsTheClickedPane() {
+		using (Form window = new Form()) {
+			window.Controls.Add((Control)surface.View);
+			window.Show();
+			bar.MaximumBarButtonCount = 0;
+			bar.Width = 40;
+			bar.PerformLayout();
+			Assert.Equal("MMM", NavigationBarTests.Locations(bar));
+			Menu menu = null;
+			window.BeginInvoke((MethodInvoker)delegate {
+				BindingFlags flags = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance;
+				object tracker = typeof(Control).GetProperty("ActiveTracker", flags).GetValue(bar.FindForm(), null);
+				menu = (Menu)tracker.GetType().GetField("TopMenu", flags).GetValue(tracker);
+				tracker.GetType().GetMethod("Deactivate", flags).Invoke(tracker, null);
+			});
+			NavigationBarTests.Click(bar, new Point(bar.ClientSize.Width - 6, bar.ClientSize.Height - 10), MouseButtons.Left);
+			Assert.Equal(7, menu.MenuItems.Count);
+			menu.MenuItems[6].PerformClick();
+			Assert.Same(bar.Panes[2], bar.SelectedPane);
+		}
 	}
 
 	[Fact]

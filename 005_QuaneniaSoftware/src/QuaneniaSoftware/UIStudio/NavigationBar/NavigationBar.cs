@@ -37,6 +37,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		private	NavigationPane					selectedPane						= null;
 		private	ImageList						smallImageList						= null;
 		private ToolTip							toolTip;
+		private OwnerDrawContextMenu			overflowContextMenu					= null;
 		private IUIElement						currentToolTip						= null;
 		private	NavigationPaneButtonPanel		barButtons							= new NavigationPaneButtonPanel();
 		private NavigationBarHeaderElement		_buttonsArea						= new NavigationBarHeaderElement();
@@ -104,7 +105,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 		private void MenuItemOverflowedNavigationPanes_Click(object sender, EventArgs e) {
 			MenuItem	menuItem = ((MenuItem)sender);
-			int			itemIndex = menuItem.Index - 5;
+			int			itemIndex = menuItem.Index - (DesignMode ? 4 : 5);
 			int			tempButtonCount = 0;
 			
 			// Go through the list of panes
@@ -224,6 +225,12 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				// Show the context menu for the overflow menu button
 				case NavigationBarContextMenuSource.OverflowMenuButtonLeftClick: {
 
+					// The menu shown last is released here, once its click has been handled
+					if (overflowContextMenu != null) {
+						overflowContextMenu.ImageList.Dispose();
+						overflowContextMenu.Dispose();
+					}
+
 					// Create an image list for the menu item images
 					ImageList contextMenuImageList = new ImageList();
 					contextMenuImageList.Images.Add(AssemblyInfo.Instance.Resources.GetIcon(IconResource.ShowMoreButtons));
@@ -301,6 +308,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 						ownerDrawContextMenu.MenuItems.Remove(ownerDrawMenuItemOptions);
 					
 					// Show the context menu
+					overflowContextMenu = ownerDrawContextMenu;
 					((ContextMenu)ownerDrawContextMenu).Show(this, PointToClient(new Point(e.Bounds.Right, e.Bounds.Top + (e.Bounds.Height / 2))));
 					break;
 				}
@@ -461,6 +469,12 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					renderer = null;
 				}
 				
+				toolTip.Dispose();
+				if (overflowContextMenu != null) {
+					overflowContextMenu.ImageList.Dispose();
+					overflowContextMenu.Dispose();
+				}
+
 				// Dispose of the license
 				if (license != null) {
 					license.Dispose();
@@ -908,6 +922,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				// Update selection
 				SetSelectedPane(currentNavigationPane, true, false);
 			}
+			formNavigationBarOptions.Dispose();
 		}
 		
 		/// <summary>

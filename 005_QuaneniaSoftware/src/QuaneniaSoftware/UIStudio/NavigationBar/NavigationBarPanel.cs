@@ -29,6 +29,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		private Image										image;
 		private QuaneniaLicense									license;
 		private INavigationBarRenderer								renderer;
+		private NavigationBarRenderer								ownRenderer;
 		private NavigationBarHeaderElement											headerContainer = new NavigationBarHeaderElement();
 		private NavigationBarPanelStyle						style = NavigationBarPanelStyle.Normal;
 
@@ -147,6 +148,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					this.renderer.PropertyChanged -= new EventHandler(this.OnRendererPropertyChanged);
 					this.renderer = null;
 				}
+				if (this.ownRenderer != null) {
+					this.ownRenderer.Dispose();
+					this.ownRenderer = null;
+				}
 				if (this.license != null) {
 					this.license.Dispose();
 					this.license = null;
@@ -220,7 +225,9 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// Resets the renderer to its default value.
 		/// </summary>
 		public virtual void ResetRenderer() {
-			this.Renderer = NavigationBarRenderer.DefaultRenderer;
+			// The renderer made here listens to a system event, so the one it replaces is released
+			if (this.ownRenderer != null) this.ownRenderer.Dispose();
+			this.Renderer = this.ownRenderer = NavigationBarRenderer.DefaultRenderer;
 		}
 
 		/// <summary>
@@ -228,7 +235,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be persisted; otherwise, false.</returns>
 		public virtual bool ShouldSerializeRenderer() {
-			return ((this.Renderer == null) || (!this.Renderer.Equals(NavigationBarRenderer.DefaultRenderer)));
+			using (NavigationBarRenderer newDefaultRenderer = NavigationBarRenderer.DefaultRenderer)
+				return ((this.Renderer == null) || (!this.Renderer.Equals(newDefaultRenderer)));
 		}
 
 		/// <summary>
@@ -623,7 +631,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// Resets the ResetAllPropertiesOnSystemColorChange to its default value.
 		/// </summary>
 		public virtual void ResetResetAllPropertiesOnSystemColorChange() {
-			this.ResetAllPropertiesOnSystemColorChange = false;
+			this.ResetAllPropertiesOnSystemColorChange = true;
 		}
 
 		/// <summary>

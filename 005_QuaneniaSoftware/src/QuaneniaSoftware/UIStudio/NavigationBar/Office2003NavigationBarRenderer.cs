@@ -663,7 +663,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be serialized; otherwise, false.</returns>
 		public virtual bool ShouldSerializeNavigationBarHeaderFont() {
-			return (!this.NavigationBarHeaderFont.Equals(new System.Drawing.Font(StringShifter.ShiftCharacters("ᒪᓛᓒᓊᓕ"), 12, FontStyle.Bold)));
+			using (System.Drawing.Font defaultFont = new System.Drawing.Font(StringShifter.ShiftCharacters("ᒪᓛᓒᓊᓕ"), 12, FontStyle.Bold))
+				return (!this.NavigationBarHeaderFont.Equals(defaultFont));
 		}
 
 		/// <summary>
@@ -979,7 +980,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be serialized; otherwise, false.</returns>
 		public virtual bool ShouldSerializeNavigationBarSubHeaderFont() {
-			return (!this.NavigationBarSubHeaderFont.Equals(new System.Drawing.Font(StringShifter.ShiftCharacters("ᒽᓊᓑᓘᓖᓊ"), 8)));
+			using (System.Drawing.Font defaultFont = new System.Drawing.Font(StringShifter.ShiftCharacters("ᒽᓊᓑᓘᓖᓊ"), 8))
+				return (!this.NavigationBarSubHeaderFont.Equals(defaultFont));
 		}
 
 		/// <summary>
@@ -1192,7 +1194,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be serialized; otherwise, false.</returns>
 		public virtual bool ShouldSerializeNavigationPaneDefaultButtonFont() {
-			return (!this.NavigationPaneDefaultButtonFont.Equals(new System.Drawing.Font(StringShifter.ShiftCharacters("ᒽᓊᓑᓘᓖᓊ"), 8, FontStyle.Bold)));
+			using (System.Drawing.Font defaultFont = new System.Drawing.Font(StringShifter.ShiftCharacters("ᒽᓊᓑᓘᓖᓊ"), 8, FontStyle.Bold))
+				return (!this.NavigationPaneDefaultButtonFont.Equals(defaultFont));
 		}
 
 		/// <summary>

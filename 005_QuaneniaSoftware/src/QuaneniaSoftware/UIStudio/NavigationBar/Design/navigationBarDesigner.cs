@@ -56,7 +56,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// </summary>
 		private void OnShowFewerButtonsVerb(object sender, EventArgs e) {
 			if (this.NavigationBar.CanShowFewerBarButtons)
-				this.NavigationBar.MaximumBarButtonCount -= 1;
+				TypeDescriptor.GetProperties(this.NavigationBar)["MaximumBarButtonCount"].SetValue(this.NavigationBar, this.NavigationBar.MaximumBarButtonCount - 1);
 		}
 
 		/// <summary>
@@ -64,7 +64,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar.Design {
 		/// </summary>
 		private void OnShowMoreButtonsVerb(object sender, EventArgs e) {
 			if (this.NavigationBar.CanShowMoreBarButtons)
-				this.NavigationBar.MaximumBarButtonCount += 1;
+				TypeDescriptor.GetProperties(this.NavigationBar)["MaximumBarButtonCount"].SetValue(this.NavigationBar, this.NavigationBar.MaximumBarButtonCount + 1);
 		}
 
 		/// <summary>
