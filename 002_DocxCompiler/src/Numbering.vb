@@ -20,7 +20,7 @@ Class Numbering
     End Property
 
     ''' <summary>
-    ''' numIds count up from 1, one per inserted list, and are not read from the file.
+    ''' numIds count up from the highest one in the file, one per inserted list.
     ''' </summary>
     Dim m_lastNumId As Integer = 0
     ReadOnly Property LastNumId() As String
@@ -53,11 +53,15 @@ Class Numbering
                 ElseIf absnum.Attributes.GetNamedItem("w:abstractNumId").Value = "1" Then
                     numberedAbstractNum = absnum
                 End If
+                ' New numbered abstract definitions get the Ids after the highest one found.
+                lastAbstractNumId = Math.Max(lastAbstractNumId, CInt(absnum.Attributes.GetNamedItem("w:abstractNumId").Value))
             Next
-            ' New numbered abstract definitions therefore get Ids 2, 3, and so on.
-            lastAbstractNumId = 1
+            For Each num As XmlNode In xd.DocumentElement.GetElementsByTagName("w:num")
+                m_lastNumId = Math.Max(m_lastNumId, CInt(num.Attributes.GetNamedItem("w:numId").Value))
+            Next
         Catch ex As Exception
-            'Catch Exceptions
+            ' A part that cannot be read leaves no list to insert into.
+            Throw
         End Try
 
     End Sub

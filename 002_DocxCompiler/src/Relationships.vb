@@ -38,7 +38,8 @@ Class Relationships
             xd.Load(relsFile)
             ParseRels()
         Catch ex As Exception
-            'Catch Exceptions 
+            ' A part that cannot be read leaves no relationship to insert into.
+            Throw
         End Try
     End Sub
 
@@ -58,8 +59,7 @@ Class Relationships
         Dim id As String
 
         ' Only hyperlink and image relationships are indexed, and other types stay in the file as
-        ' they are. If the same target is listed twice under one type, Add throws and parsing
-        ' stops.
+        ' they are. If the same target is listed twice under one type, the last Id is kept.
         For Each relation As XmlNode In xd.DocumentElement.GetElementsByTagName("Relationship")
 
             nodeType = relation.Attributes.GetNamedItem("Type").Value
@@ -67,13 +67,13 @@ Class Relationships
             If (nodeType = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/hyperlink") Then
                 target = relation.Attributes.GetNamedItem("Target").Value
                 id = relation.Attributes.GetNamedItem("Id").Value
-                hyperlinks.Add(target, id)
+                hyperlinks(target) = id
 
             ElseIf (nodeType = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/image") Then
                 ' The key is the bare escaped name that InsertImage looks up, without media/.
                 target = System.Text.RegularExpressions.Regex.Replace(relation.Attributes.GetNamedItem("Target").Value, "^media/", "")
                 id = relation.Attributes.GetNamedItem("Id").Value
-                images.Add(target, id)
+                images(target) = id
             End If
         Next
     End Sub

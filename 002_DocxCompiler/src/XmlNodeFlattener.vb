@@ -127,8 +127,8 @@ Friend MustInherit Class XmlNodeFlattener
         If node1 Is Nothing AndAlso Not node2 Is Nothing Then Return node2.Clone
         If Not node1 Is Nothing AndAlso node2 Is Nothing Then Return node1.Clone
         ' Nodes with different names are not merged, and node1 wins. Otherwise node1's children
-        ' come first, and node2's are appended only when no child has identical OuterXml, so a
-        ' child that differs only in attributes is still added.
+        ' come first, and node2's are appended only when no child has the same name, so a child
+        ' that differs only in attributes, such as another font size, keeps node1's value.
         If node1.Name <> node2.Name Then Return node1.Clone
 
         Dim mergedNode As XmlNode = node1.Clone
@@ -144,7 +144,7 @@ Friend MustInherit Class XmlNodeFlattener
 
     Private Function NodeContainsSameChild(ByVal node As XmlNode, ByVal child As XmlNode) As Boolean
         For Each ch As XmlNode In node.ChildNodes
-            If child.OuterXml = ch.OuterXml Then Return True
+            If child.Name = ch.Name Then Return True
         Next
         Return False
     End Function

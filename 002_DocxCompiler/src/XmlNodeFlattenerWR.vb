@@ -120,8 +120,8 @@ Friend Class XmlNodeFlattenerWR
     ''' of the parentRPr</param>
     Private Sub MergeRprs(ByVal parentRpr As XmlNode, ByVal nestedWr As XmlNode)
         ' The nested run's rPr is passed first, so its own children are kept and outer children
-        ' are added only when no identical one exists. For example, inner (w:b) with outer (w:i,
-        ' w:b) gives (w:b, w:i).
+        ' are added only when none of the same name exists. For example, inner (w:b) with outer
+        ' (w:i, w:b) gives (w:b, w:i).
         Dim wrRpr As XmlNode = GetChildByTagName(nestedWr, "w:rPr")
         Dim mergedrPr As XmlNode = MergeNodes(wrRpr, parentRpr)
         ' When neither run has an rPr, the run is left unchanged.

@@ -28,6 +28,9 @@ Public Class FlattenTests
                      Flatten("<w:r><w:rPr><w:i/><w:b/></w:rPr><w:t>a</w:t><w:r><w:rPr><w:b/></w:rPr><w:t>b</w:t></w:r>" &
                              "<w:hyperlink><w:r><w:t>c</w:t></w:r></w:hyperlink><w:t>d</w:t></w:r>" &
                              "<w:r><w:t>e</w:t><w:r><w:t>f</w:t></w:r></w:r>"))
+        ' A property that both runs set keeps the nested run's value.
+        Assert.Equal("<w:r><w:rPr><w:sz w:val=""24"" /></w:rPr><w:t>a</w:t></w:r><w:r><w:rPr><w:sz w:val=""20"" /></w:rPr><w:t>b</w:t></w:r>",
+                     Flatten("<w:r><w:rPr><w:sz w:val=""24""/></w:rPr><w:t>a</w:t><w:r><w:rPr><w:sz w:val=""20""/></w:rPr><w:t>b</w:t></w:r></w:r>"))
     End Sub
 
     <Fact>

@@ -40,6 +40,18 @@ Public Class NumberingRelationshipsTests
     End Sub
 
     <Fact>
+    Public Sub InsertList_TakesIdsAfterTheHighestInTheFile()
+        Dim f As String = TempFile()
+        File.WriteAllText(f, "<w:numbering xmlns:w=""" & W & """><w:abstractNum w:abstractNumId=""0""/><w:abstractNum w:abstractNumId=""1""/>" &
+                             "<w:abstractNum w:abstractNumId=""4""/><w:num w:numId=""7""><w:abstractNumId w:val=""4""/></w:num></w:numbering>")
+        Dim n As New Numbering(f)
+        Assert.Equal("8", n.InsertList(ListType.numbered))
+        Assert.Equal("5", CType(n.NumberingElement.FirstChild, XmlElement).GetAttribute("abstractNumId", W))
+        Assert.Equal("5", CType(n.NumberingElement.LastChild.FirstChild, XmlElement).GetAttribute("val", W))
+        File.Delete(f)
+    End Sub
+
+    <Fact>
     Public Sub Relationships_CreatesMissingFileAndGivesOneIdPerEscapedTarget()
         Dim f As String = TempFile()
         Dim rels As New Relationships(f)
