@@ -32,7 +32,10 @@ namespace Zalnolor.XmlCharactersFixer
             if (file.Contains('*') || file.Contains('?'))
             {
                 // File name contains wildcard characters ('*' or '?'), find all files to process.
+                // A bare pattern is looked up in the current directory.
                 string path = Path.GetDirectoryName(file);
+                if (path.Length == 0)
+                    path = ".";
                 string searchPattern = Path.GetFileName(file);
                 files = Directory.GetFiles(path, searchPattern, SearchOption.TopDirectoryOnly);
             }
@@ -69,16 +72,22 @@ namespace Zalnolor.XmlCharactersFixer
         /// <param name="filename">Full path of the file.</param>
         private static void ProcessFile(string filename)
         {
-            // Reades the whole file.
-            string xml = File.ReadAllText(filename);
+            // Reades the whole file, noting its encoding from the byte order mark (UTF-8 without one).
+            string xml;
+            Encoding encoding;
+            using (StreamReader reader = new StreamReader(filename, new UTF8Encoding(false), true))
+            {
+                xml = reader.ReadToEnd();
+                encoding = reader.CurrentEncoding;
+            }
 
             // Test the content.
             if (!IsValidXmlString(xml))
             {
                 // Some characters must be encoded.
                 xml = EncodeXmlString(xml);
-                // Save the file.
-                File.WriteAllText(filename, xml);
+                // Save the file in the encoding it was read in.
+                File.WriteAllText(filename, xml, encoding);
             }
         }
 
@@ -121,7 +130,13 @@ namespace Zalnolor.XmlCharactersFixer
             {
                 char ch = text[i];
 
-                if (!XmlConvert.IsXmlChar(ch))
+                // A valid surrogate pair stands for one allowed character and is kept.
+                if (i + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[i + 1], ch))
+                {
+                    builder?.Append(ch).Append(text[i + 1]);
+                    i++;
+                }
+                else if (!XmlConvert.IsXmlChar(ch))
                 {
                     if (builder == null)
                     {

@@ -5,10 +5,10 @@ using Xunit;
 
 public class ProgramTests
 {
-    static int Run(string file, out string output)
+    static int Run(string file, out string output, string workingDirectory = "")
     {
         string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "XmlCharactersFixer.exe");
-        var start = new ProcessStartInfo("mono", "\"" + exe + "\" \"" + file + "\"") { RedirectStandardOutput = true, UseShellExecute = false };
+        var start = new ProcessStartInfo("mono", "\"" + exe + "\" \"" + file + "\"") { RedirectStandardOutput = true, UseShellExecute = false, WorkingDirectory = workingDirectory };
         using (var process = Process.Start(start))
         {
             output = process.StandardOutput.ReadToEnd();
@@ -54,6 +54,11 @@ public class ProgramTests
         Assert.Equal("_0x0001_", File.ReadAllText(Path.Combine(folder, "1.xml")));
         Assert.Equal("_0x0008_", File.ReadAllText(Path.Combine(folder, "2.xml")));
         Assert.Equal("\u0001", File.ReadAllText(Path.Combine(folder, "3.txt")));
+
+        // A bare pattern names files in the current directory
+        File.WriteAllText(Path.Combine(folder, "4.xml"), "\u0002");
+        Assert.Equal(0, Run("*.xml", out _, folder));
+        Assert.Equal("_0x0002_", File.ReadAllText(Path.Combine(folder, "4.xml")));
     }
 
     [Fact]
