@@ -48,22 +48,28 @@ Namespace Zalnolor.VSdocmanCmdLine
         End Sub
 
         ''' <summary>
-        ''' Recursive and depth-first: each child is followed by its own descendants. GetProcessById
-        ''' throws if a child exits between the query and the call.
+        ''' Recursive and depth-first: each child is followed by its own descendants. A child that
+        ''' exits between the query and GetProcessById is left out, but not its descendants.
         ''' </summary>
         Public Shared Function GetAllProcessesSpawnedBy(parentProcessId As UInteger) As List(Of Process)
             Dim result As New List(Of Process)
-            Dim searcher As New ManagementObjectSearcher("SELECT * FROM Win32_Process WHERE ParentProcessId=" & Convert.ToString(parentProcessId))
-            Dim processList = searcher.Get()
+            Using searcher As New ManagementObjectSearcher("SELECT * FROM Win32_Process WHERE ParentProcessId=" & Convert.ToString(parentProcessId))
+                Using processList = searcher.Get()
 
-            If processList.Count > 0 Then
-                For Each instance As ManagementObject In processList
-                    Dim childProcessId As UInteger = DirectCast(instance("ProcessId"), UInteger)
-                    Dim childProcessName As Process = Process.GetProcessById(CInt(childProcessId))
-                    result.Add(childProcessName)
-                    result.AddRange(GetAllProcessesSpawnedBy(childProcessId))
-                Next
-            End If
+                    If processList.Count > 0 Then
+                        For Each instance As ManagementObject In processList
+                            Dim childProcessId As UInteger = DirectCast(instance("ProcessId"), UInteger)
+                            Try
+                                Dim childProcessName As Process = Process.GetProcessById(CInt(childProcessId))
+                                result.Add(childProcessName)
+                            Catch ex As ArgumentException
+                                ' The child has exited since the query; its own children are still looked for.
+                            End Try
+                            result.AddRange(GetAllProcessesSpawnedBy(childProcessId))
+                        Next
+                    End If
+                End Using
+            End Using
 
             Return result
         End Function
