@@ -69,9 +69,9 @@ var index = {2};
             Try
                 ' If reading fails, html stays empty and the loop still adds a title, so
                 ' titles keeps one entry per file index for the second loop.
-                Dim sr As New StreamReader(files(fileIndex).ToString(), Encoding.UTF8)
-                html = sr.ReadToEnd()
-                sr.Close()
+                Using sr As New StreamReader(files(fileIndex).ToString(), Encoding.UTF8)
+                    html = sr.ReadToEnd()
+                End Using
             Catch ex As Exception
                 Console.WriteLine("ERROR: " + ex.ToString())
             End Try
