@@ -158,6 +158,8 @@ Module Module1
         Dim UnicodeCode As Integer = Convert.ToInt32(c)
 
         If UnicodeCode > 127 Then
+            ' RTF reads the code as a signed 16-bit number, so codes above 32767 are written negative.
+            If UnicodeCode > 32767 Then UnicodeCode -= 65536
             Return String.Format("\u{0}?", UnicodeCode.ToString())
         Else
             Return c
