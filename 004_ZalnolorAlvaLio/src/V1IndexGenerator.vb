@@ -69,7 +69,7 @@ var index = {2};
             Try
                 ' If reading fails, html stays empty and the loop still adds a title, so
                 ' titles keeps one entry per file index for the second loop.
-                Using sr As New StreamReader(files(fileIndex).ToString(), Encoding.UTF8)
+                Using sr As New StreamReader(files(fileIndex), Encoding.UTF8)
                     html = sr.ReadToEnd()
                 End Using
             Catch ex As Exception
@@ -96,25 +96,25 @@ var index = {2};
             Next
         Next
 
-        Dim temp As New StringBuilder()
+        Dim listItems As New StringBuilder()
 
         For i = 0 To files.Count - 1
-            Dim filepath = files(i).ToString()
+            Dim filepath = files(i)
             filepath = GetRelativeUrl(filepath, inputDir)
             ' Backslashes become forward slashes so the href is a URL path.
             filepath = filepath.Replace("\", "/")
 
-            temp.Append(String.Format(templateItem, i, filepath, titles(i)))
+            listItems.Append(String.Format(templateItem, i, filepath, titles(i)))
             'hlavne kvoli debugu
-            temp.Append(vbNewLine)
+            listItems.Append(vbNewLine)
         Next
 
-        Dim n As New StringBuilder()
+        Dim indexObject As New StringBuilder()
 
         ' Skips the comma before the first entry.
         Dim first As Boolean = True
 
-        n.Append("{")
+        indexObject.Append("{")
 
         For Each key In searchIndexDictionary.Keys
             Dim item As String
@@ -129,17 +129,17 @@ var index = {2};
             ' Passing True makes the key a quoted JavaScript string, e.g. "help":[0, 3].
             item += String.Format("{0}:[{1}]", HttpUtility.JavaScriptStringEncode(key, True), searchIndexDictionary.Item(key))
 
-            n.Append(item)
+            indexObject.Append(item)
 
         Next
 
-        n.Append("}")
+        indexObject.Append("}")
 
-        Dim newHtmlSearch As String = String.Format(templatePageSearch, temp.ToString(), files.Count, n.ToString())
+        Dim newHtmlSearch As String = String.Format(templatePageSearch, listItems.ToString(), files.Count, indexObject.ToString())
 
         ' False overwrites any existing output file.
-        Using sr As New StreamWriter(outputFile, False, Encoding.UTF8)
-            sr.Write(newHtmlSearch)
+        Using sw As New StreamWriter(outputFile, False, Encoding.UTF8)
+            sw.Write(newHtmlSearch)
         End Using
     End Sub
 End Class
