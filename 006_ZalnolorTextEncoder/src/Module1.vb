@@ -40,11 +40,11 @@ Module Module1
             Dim curDirectory As String = Path.GetDirectoryName(filename)
 
             'get filename
-            Dim file As String = Path.GetFileName(filename)
+            Dim filePattern As String = Path.GetFileName(filename)
 
             ' If no file matches, the loop never runs and the result is RETURN_OK.
-            Dim files As String() = Directory.GetFiles(curDirectory, file)
-            For Each file In files
+            Dim files As String() = Directory.GetFiles(curDirectory, filePattern)
+            For Each file As String In files
                 ' Processing stops at the first failing file; files already handled stay
                 ' rewritten.
                 If processFile(Path.Combine(curDirectory, file), cp1, cp2) = RETURN_ERROR Then Return RETURN_ERROR
