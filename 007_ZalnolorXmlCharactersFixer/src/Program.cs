@@ -61,7 +61,7 @@ namespace Zalnolor.XmlCharactersFixer
             }
             catch (Exception ex)
             {
-                Console.WriteLine($"XmlCharactersFixer.exe" + "\n" + $"Error: {ex.ToString()}");
+                Console.WriteLine("XmlCharactersFixer.exe" + "\n" + $"Error: {ex}");
                 Environment.Exit(3);
             }
         }
@@ -162,8 +162,7 @@ namespace Zalnolor.XmlCharactersFixer
         /// <returns>Encoded escape sequence.</returns>
         private static string EncodeXmlChar(char chr)
         {
-            string s = ((int)chr).ToString("X4");
-            return $"_0x{s}_";
+            return $"_0x{(int)chr:X4}_";
         }
     }
 }
