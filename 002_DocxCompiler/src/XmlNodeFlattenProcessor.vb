@@ -33,8 +33,6 @@ Friend Class XmlNodeFlattenProcessor
     Public Function Flatten(ByVal node As XmlNode) As List(Of XmlNode)
         Dim flatNodes As New List(Of XmlNode)
 
-        Dim nodeReplaceNeeded As Boolean = False
-
         If node.NodeType <> XmlNodeType.Element Then
             Return flatNodes
         End If
