@@ -4,7 +4,7 @@ Imports DocxCompiler
 
 ''' <summary>
 ''' Writes a small numbering part, a document body and uses a missing relationships part, runs the
-''' three jobs of the library on them and prints what they give.
+''' library's numbering, relationships and flattening on them and prints what they give.
 ''' </summary>
 Module Program
     Const W As String = "http://schemas.openxmlformats.org/wordprocessingml/2006/main"
@@ -13,7 +13,7 @@ Module Program
         Dim dir As String = If(args.Length > 0, args(0), Path.Combine(Path.GetTempPath(), "DocxCompilerExample"))
         Directory.CreateDirectory(dir)
 
-        ' 1. Numbering: one bullet list and two numbered lists.
+        ' Numbering: one bullet list and two numbered lists.
         Dim numFile As String = Path.Combine(dir, "numbering.xml")
         File.WriteAllText(numFile, "<w:numbering xmlns:w=""" & W & """>" &
             "<w:abstractNum w:abstractNumId=""0""><w:lvl w:ilvl=""0""><w:numFmt w:val=""bullet""/></w:lvl></w:abstractNum>" &
@@ -26,7 +26,7 @@ Module Program
         numbering.Save()
         Console.WriteLine(File.ReadAllText(numFile))
 
-        ' 2. Relationships: the part is created because the file is missing.
+        ' Relationships: the part is created because the file is missing.
         Dim relsFile As String = Path.Combine(dir, "document.xml.rels")
         File.Delete(relsFile)
         Dim rels As New Relationships(relsFile)
@@ -36,7 +36,7 @@ Module Program
         rels.Save()
         Console.WriteLine(File.ReadAllText(relsFile))
 
-        ' 3. Flattening: a paragraph holding a table, a run holding a run and a hyperlink, and a
+        ' Flattening: a paragraph holding a table, a run holding a run and a hyperlink, and a
         ' w:t holding an element.
         Dim xd As New XmlDocument
         xd.LoadXml("<w:body xmlns:w=""" & W & """><w:p>" &
