@@ -177,13 +177,13 @@ Namespace Zalnolor.VSdocmanCmdLine
                 End Try
 
                 ' Get the VSdocmanConnector from the globals dictionary.
-                Dim g As Object = dte.Globals()("VSdocmanConnector")
+                Dim vsdocmanConnector As Object = dte.Globals()("VSdocmanConnector")
                 Dim logWriter As New LogWriter()
                 ' This surfaces through the generic Catch as exitCodes.vsError, not vsNotFound.
-                If g Is Nothing Then Throw New System.ApplicationException("VSdocman couldn't be found in Visual Studio process.")
+                If vsdocmanConnector Is Nothing Then Throw New System.ApplicationException("VSdocman couldn't be found in Visual Studio process.")
 
                 ' Pass the message output buffer file path to the VSdocmanConnector.
-                g.CmdLineLogFile = logWriter.tmpLogFile
+                vsdocmanConnector.CmdLineLogFile = logWriter.tmpLogFile
                 ' Starts after the connector has been given the file path, so add-in messages
                 ' written during the operation reach the console.
                 logWriter.startLogging()
@@ -195,8 +195,8 @@ Namespace Zalnolor.VSdocmanCmdLine
                 Select Case arguments.operation
                     ' Unspecified was rejected earlier, so every reachable operation has a Case.
                     Case VsdocmanOperations.CompileProject
-                        g.LoadProject(arguments.projectPath)
-                        WaitUntilSolutionLoaded(g, arguments.SolutionLoadedWait)
+                        vsdocmanConnector.LoadProject(arguments.projectPath)
+                        WaitUntilSolutionLoaded(vsdocmanConnector, arguments.SolutionLoadedWait)
                         Dim projName As String = Path.GetFileNameWithoutExtension(arguments.projectPath)
                         Dim fullProfileName As String = GetExtendedProfileName(arguments)
                         ' The project is addressed by its file name without extension, e.g.
@@ -205,14 +205,14 @@ Namespace Zalnolor.VSdocmanCmdLine
                         ' profile as the separate argument.
                         dte.ExecuteCommand(String.Format("VSdocman.CompileProject ""{0}"" ""{1}""", projName, fullProfileName))
                     Case VsdocmanOperations.CompileSolution
-                        g.LoadSolution(arguments.solutionPath)
-                        WaitUntilSolutionLoaded(g, arguments.SolutionLoadedWait)
+                        vsdocmanConnector.LoadSolution(arguments.solutionPath)
+                        WaitUntilSolutionLoaded(vsdocmanConnector, arguments.SolutionLoadedWait)
                         ' Uses profileName rather than GetExtendedProfileName, matching the notice
                         ' that /outputPath is ignored for compileSolution.
                         dte.ExecuteCommand("VSdocman.CompileSolution", String.Format("""{0}""", arguments.profileName))
                     Case VsdocmanOperations.CompileSolutionToSingle
-                        g.LoadSolution(arguments.solutionPath)
-                        WaitUntilSolutionLoaded(g, arguments.SolutionLoadedWait)
+                        vsdocmanConnector.LoadSolution(arguments.solutionPath)
+                        WaitUntilSolutionLoaded(vsdocmanConnector, arguments.SolutionLoadedWait)
                         Dim fullProfileName As String = GetExtendedProfileName(arguments)
                         dte.ExecuteCommand("VSdocman.CompileSolutionToSingle", String.Format("""{0}""", fullProfileName))
                 End Select
@@ -275,16 +275,16 @@ Namespace Zalnolor.VSdocmanCmdLine
             ' ":^:", no second separator is added.
             Dim result As String = arguments.profileName
 
-            Dim profileNeedsInsert As Boolean = result.Contains(":^:")
+            Dim profileHasParameters As Boolean = result.Contains(":^:")
 
             If arguments.argumentExists("/outputPath") Then
                 ' Add the new output parameter to be passed.
                 Dim insert As String = ":^:"
-                If profileNeedsInsert Then insert = ""
+                If profileHasParameters Then insert = ""
                 result = String.Format("{0}{1}<add key='VBdocman_outputPath'><![CDATA[{2}]]></add>", _
                     result, insert, arguments.OutputPath)
 
-                profileNeedsInsert = True
+                profileHasParameters = True
             End If
 
             Return result
@@ -302,7 +302,7 @@ Namespace Zalnolor.VSdocmanCmdLine
             Catch ex As Exception
                 ' Nothing. Backward compatibility.
             End Try
-            WaitUntilSolutionLoaded2(vsdocmanConnectObj)
+            WaitUntilSolutionFullyLoaded(vsdocmanConnectObj)
             If solutionLoadedWait > 0 Then
                 ' The value is in seconds, e.g. 5 sleeps 5000 ms. This extra wait always follows
                 ' the polling loop.
@@ -313,7 +313,7 @@ Namespace Zalnolor.VSdocmanCmdLine
         ''' <summary>
         ''' Waits until the solution is loaded by inspecting the state in VSdocmanConnector.
         ''' </summary>
-        Private Sub WaitUntilSolutionLoaded2(vsdocmanConnectObj As Object)
+        Private Sub WaitUntilSolutionFullyLoaded(vsdocmanConnectObj As Object)
             ' Wait until waitCounter (in milliseconds) reaches maxWait value or
             ' until IsSolutionFullyLoaded is true.
             Dim waitCounter As Integer = 0

@@ -60,8 +60,8 @@ Namespace Zalnolor.VSdocmanCmdLine
                         For Each instance As ManagementObject In processList
                             Dim childProcessId As UInteger = DirectCast(instance("ProcessId"), UInteger)
                             Try
-                                Dim childProcessName As Process = Process.GetProcessById(CInt(childProcessId))
-                                result.Add(childProcessName)
+                                Dim childProcess As Process = Process.GetProcessById(CInt(childProcessId))
+                                result.Add(childProcess)
                             Catch ex As ArgumentException
                                 ' The child has exited since the query; its own children are still looked for.
                             End Try

@@ -8,15 +8,15 @@ Namespace Zalnolor.VSdocmanCmdLine
 
         Public Overrides ReadOnly Property Message As String
             Get
-                Dim msg2 As String = "The " + version + " couldn't be found or started."
+                Dim msg As String = "The " + version + " couldn't be found or started."
                 If Not additionalInfo Is Nothing Then
-                    msg2 = msg2 + vbCrLf + additionalInfo
+                    msg = msg + vbCrLf + additionalInfo
                 End If
                 If Not InnerException Is Nothing Then
-                    msg2 &= vbCrLf + "Inner exception:"
-                    msg2 = msg2 + vbCrLf + InnerException.ToString
+                    msg &= vbCrLf + "Inner exception:"
+                    msg = msg + vbCrLf + InnerException.ToString
                 End If
-                Return msg2
+                Return msg
             End Get
         End Property
 
