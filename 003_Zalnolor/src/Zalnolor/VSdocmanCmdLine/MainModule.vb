@@ -409,9 +409,6 @@ Namespace Zalnolor.VSdocmanCmdLine
         Private Sub consoleEvents_Closing(sender As Object, e As ConsoleClosingEventArgs) Handles consoleEvents.Closing
             Try
                 ' Close the VS instance when the console is closing.
-                Dim execName As String = Environment.GetCommandLineArgs(0)
-                execName = Path.GetFileName(execName)
-
                 devenv.CloseIde()
             Catch ex As Exception
                 ' Nothing.
