@@ -9,14 +9,14 @@ using QuaneniaSoftware.Products.UIStudio.NavigationBar;
 
 namespace QuaneniaSoftware.UIStudio.NavigationBar {
 	/// <summary>
-	/// Represents the method that handles the <see cref="NavigationBar.ContextMenuDisplay"/> event.
+	/// Represents the method that handles the <see cref="NavigationBar.ContextMenuRequested"/> event.
 	/// </summary>
 	/// <param name="sender">The source of the event.</param>
 	/// <param name="e">A <see cref="NavigationBarContextMenuEventArgs"/> that provides data for the event.</param>
 	public delegate void NavigationBarContextMenuEventHandler(object sender, NavigationBarContextMenuEventArgs e);
 	
 	/// <summary>
-	/// Indicates the source of a <see cref="NavigationBar.ContextMenuDisplay"/> event.
+	/// Indicates the source of a <see cref="NavigationBar.ContextMenuRequested"/> event.
 	/// </summary>
 	public enum NavigationBarContextMenuSource {
 		/// <summary>
@@ -82,7 +82,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 	}
 
 	/// <summary>
-	/// Represents the method that handles the <see cref="NavigationBar.SelectedNavigationPaneButtonChanging"/> event.
+	/// Represents the method that handles the <see cref="NavigationBar.SelectionChanging"/> event.
 	/// </summary>
 	/// <param name="sender">The source of the event.</param>
 	/// <param name="e">A <see cref="NavigationPaneCancelEventArgs"/> that provides data for the event.</param>
