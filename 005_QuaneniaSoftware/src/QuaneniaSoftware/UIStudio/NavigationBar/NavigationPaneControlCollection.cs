@@ -1,6 +1,6 @@
 using System.Windows.Forms;
 
-namespace QuaneniaSoftware.WinUICore {
+namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 	/// <summary>
 	/// The collection of the controls placed on a navigation pane.
