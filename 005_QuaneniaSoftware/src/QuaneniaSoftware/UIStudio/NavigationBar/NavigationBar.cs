@@ -40,10 +40,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		private OwnerDrawContextMenu			overflowContextMenu					= null;
 		private IUIElement						currentToolTip						= null;
 		private	NavigationPaneButtonPanel		barButtons							= new NavigationPaneButtonPanel();
-		private NavigationBarHeaderElement		_buttonsArea						= new NavigationBarHeaderElement();
-		private NavigationBarSplitter			_overflowLogicalBarButtonContainer	= new NavigationBarSplitter();
-		private NavigationBarOverflowArea		menuBarButtons						= new NavigationBarOverflowArea();
-		private	int								fixedOverflowButtonHeight			= 100;
+		private NavigationBarHeaderElement		header								= new NavigationBarHeaderElement();
+		private NavigationBarSplitter			splitter							= new NavigationBarSplitter();
+		private NavigationBarOverflowArea		overflowArea						= new NavigationBarOverflowArea();
+		private	int								minimumPaneHeight					= 100;
 
 		/// <summary>
 		/// Occurs when a context menu needs to be displayed.
@@ -75,10 +75,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			SetStyle(ControlStyles.ContainerControl, true);
 
 			// Create the logical nodes
-			Children.Add(_buttonsArea);
-			Children.Add(_overflowLogicalBarButtonContainer);
+			Children.Add(header);
+			Children.Add(splitter);
 			Children.Add(barButtons);
-			Children.Add(menuBarButtons);
+			Children.Add(overflowArea);
 			
 			// Create the NavigationPane collection
 			navigationPanes = new NavigationPaneCollection(base.Controls);
@@ -99,7 +99,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			TypeDescriptor.GetProperties(navigationPanes[menuItem.Index])["Active"].SetValue(navigationPanes[menuItem.Index], !navigationPanes[menuItem.Index].Active);
 		}
 
-		private void MenuItemLicense_Click(object sender, EventArgs e) {
+		private void MenuItemOptions_Click(object sender, EventArgs e) {
 			ShowNavigationBarOptionsForm(FindForm());
 		}
 
@@ -214,7 +214,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 						ownerDrawContextMenu.ColorScheme = ((Office2003NavigationBarRenderer)RendererResolved).RetrieveColorScheme();
 						
 					// Options menu item
-					OwnerDrawMenuItem ownerDrawMenuItem = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜ")), new EventHandler(this.MenuItemLicense_Click));
+					OwnerDrawMenuItem ownerDrawMenuItem = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜ")), new EventHandler(this.MenuItemOptions_Click));
 					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItem);
 				
 					// Show the context menu
@@ -242,17 +242,17 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 						ownerDrawContextMenu.ColorScheme = ((Office2003NavigationBarRenderer)RendererResolved).RetrieveColorScheme();
 
 					// Show more buttons menu item
-					OwnerDrawMenuItem ownerDrawMenuItem1 = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒼᓑᓘᓠᒶᓘᓛᓎᒫᓞᓝᓝᓘᓗᓜ")), 0, new EventHandler(this.MenuItemShowMoreBarButtons_Click), Shortcut.None, null);
-					ownerDrawMenuItem1.Enabled = CanShowMoreBarButtons;
-					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItem1);
+					OwnerDrawMenuItem ownerDrawMenuItemShowMore = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒼᓑᓘᓠᒶᓘᓛᓎᒫᓞᓝᓝᓘᓗᓜ")), 0, new EventHandler(this.MenuItemShowMoreBarButtons_Click), Shortcut.None, null);
+					ownerDrawMenuItemShowMore.Enabled = CanShowMoreBarButtons;
+					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItemShowMore);
 
 					// Show less buttons menu item
-					OwnerDrawMenuItem ownerDrawMenuItem2 = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒼᓑᓘᓠᒯᓎᓠᓎᓛᒫᓞᓝᓝᓘᓗᓜ")), 1, new EventHandler(this.MenuItemShowFewerBarButtons_Click), Shortcut.None, null);
-					ownerDrawMenuItem2.Enabled = CanShowFewerBarButtons;
-					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItem2);
+					OwnerDrawMenuItem ownerDrawMenuItemShowFewer = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒼᓑᓘᓠᒯᓎᓠᓎᓛᒫᓞᓝᓝᓘᓗᓜ")), 1, new EventHandler(this.MenuItemShowFewerBarButtons_Click), Shortcut.None, null);
+					ownerDrawMenuItemShowFewer.Enabled = CanShowFewerBarButtons;
+					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItemShowFewer);
 
 					// Options menu item
-					OwnerDrawMenuItem ownerDrawMenuItemOptions = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜ")), new EventHandler(this.MenuItemLicense_Click));
+					OwnerDrawMenuItem ownerDrawMenuItemOptions = new OwnerDrawMenuItem(AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒶᓎᓗᓞᒲᓝᓎᓖᓈᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜ")), new EventHandler(this.MenuItemOptions_Click));
 					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItemOptions);
 					
 					// Pane/button visibility
@@ -321,8 +321,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <param name="removedPane">The <see cref="NavigationPane" /> that was removed from the Controls collection.</param>
 		internal void RemovePaneFromChildren(NavigationPane removedPane) {
-			if (((ILogicalTreeNode)menuBarButtons).Children.Contains(removedPane.GetButton()))
-				((ILogicalTreeNode)menuBarButtons).Children.Remove(removedPane.GetButton());
+			if (((ILogicalTreeNode)overflowArea).Children.Contains(removedPane.GetButton()))
+				((ILogicalTreeNode)overflowArea).Children.Remove(removedPane.GetButton());
 			if (((ILogicalTreeNode)barButtons).Children.Contains(removedPane.GetButton()))
 				((ILogicalTreeNode)barButtons).Children.Remove(removedPane.GetButton());
 		}
@@ -362,7 +362,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 			// Set the new selected pane
 			selectedPane = navigationPane;
-			((IUIElement)_buttonsArea).Visibility = selectedPane != null ? Visibility.Visible : Visibility.Hidden;
+			((IUIElement)header).Visibility = selectedPane != null ? Visibility.Visible : Visibility.Hidden;
 			if (selectedPane != null) {
 				selectedPane.Visible = false;
 				selectedPane.Dock = DockStyle.None;
@@ -424,7 +424,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (nonBarButtonCount == 0)
 					return false;
 				else
-					return (ClientRectangle.Height - 2 - _buttonsArea.Bounds.Height - fixedOverflowButtonHeight - _overflowLogicalBarButtonContainer.Bounds.Height - menuBarButtons.Bounds.Height > RendererResolved.NavigationPaneButtonHeight);
+					return (ClientRectangle.Height - 2 - header.Bounds.Height - minimumPaneHeight - splitter.Bounds.Height - overflowArea.Bounds.Height > RendererResolved.NavigationPaneButtonHeight);
 			}
 		}
 
@@ -493,7 +493,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <returns>The <see cref="NavigationPane" /> that occupies the specified point.</returns>
 		public NavigationPane HitTest(Point point) {
 			// Skip this if there are no panes or it's not in the button area
-			if ((navigationPanes.Count == 0) || ((!barButtons.Bounds.Contains(point)) && (!menuBarButtons.Bounds.Contains(point))))
+			if ((navigationPanes.Count == 0) || ((!barButtons.Bounds.Contains(point)) && (!overflowArea.Bounds.Contains(point))))
 				return null;
 
 			// Check bars
@@ -504,7 +504,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			}
 			else {
 				// Check overflow menu
-				result = ((IUIElement)menuBarButtons).HitTest(new PointHitTestParameters(point));
+				result = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(point));
 				if (result.Element != null) {
 					if (result.Element is NavigationPaneButton)
 						return ((NavigationPaneButton)result.Element).NavigationPane;
@@ -573,11 +573,11 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		protected override void ArrangeCore() {
 			Rectangle bounds = new Rectangle(1, 1, ClientRectangle.Width - 2, ClientRectangle.Height - 2);
-			menuBarButtons.Arrange(new Rectangle(bounds.Left, bounds.Bottom - menuBarButtons.DesiredSize.Height, bounds.Width, menuBarButtons.DesiredSize.Height));
-			barButtons.Arrange(new Rectangle(bounds.Left, menuBarButtons.Bounds.Top - barButtons.DesiredSize.Height, bounds.Width, barButtons.DesiredSize.Height));
-			_overflowLogicalBarButtonContainer.Arrange(new Rectangle(bounds.Left, barButtons.Bounds.Top - _overflowLogicalBarButtonContainer.DesiredSize.Height, bounds.Width, _overflowLogicalBarButtonContainer.DesiredSize.Height));
-			_buttonsArea.Arrange(new Rectangle(bounds.Left, bounds.Top, bounds.Width, _buttonsArea.DesiredSize.Height));
-			displayRectangle = Rectangle.FromLTRB(bounds.Left, _buttonsArea.Bounds.Bottom, bounds.Right, Math.Max(_buttonsArea.Bounds.Bottom, _overflowLogicalBarButtonContainer.Bounds.Top));
+			overflowArea.Arrange(new Rectangle(bounds.Left, bounds.Bottom - overflowArea.DesiredSize.Height, bounds.Width, overflowArea.DesiredSize.Height));
+			barButtons.Arrange(new Rectangle(bounds.Left, overflowArea.Bounds.Top - barButtons.DesiredSize.Height, bounds.Width, barButtons.DesiredSize.Height));
+			splitter.Arrange(new Rectangle(bounds.Left, barButtons.Bounds.Top - splitter.DesiredSize.Height, bounds.Width, splitter.DesiredSize.Height));
+			header.Arrange(new Rectangle(bounds.Left, bounds.Top, bounds.Width, header.DesiredSize.Height));
+			displayRectangle = Rectangle.FromLTRB(bounds.Left, header.Bounds.Bottom, bounds.Right, Math.Max(header.Bounds.Bottom, splitter.Bounds.Top));
 			if (selectedPane != null)
 				selectedPane.Bounds = displayRectangle;
 		}
@@ -591,23 +591,23 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			Size size = new Size(ClientRectangle.Width - 2, ClientRectangle.Height - 2);
 
 			// Keep track of renderer values for readability
-			int overflowButtonHeight = RendererResolved.NavigationPaneButtonOverflowWidth;
+			int overflowButtonWidth = RendererResolved.NavigationPaneButtonOverflowWidth;
 			int paneButtonHeight = RendererResolved.NavigationPaneButtonHeight;
 
 			// Intialize counters
 			int itemCounter = 0;
 			
 			// Measure the header
-			_buttonsArea.Measure(g, size);
+			header.Measure(g, size);
 
 			// Measure the splitter
-			_overflowLogicalBarButtonContainer.Measure(g, size);
+			splitter.Measure(g, size);
 			
 			// Calculate the visible buttons to show
 			int freeBarButtonSpace = size.Height - 
-				_buttonsArea.DesiredSize.Height - 
-				fixedOverflowButtonHeight - 
-				_overflowLogicalBarButtonContainer.DesiredSize.Height - 
+				header.DesiredSize.Height - 
+				minimumPaneHeight - 
+				splitter.DesiredSize.Height - 
 				paneButtonHeight;
 			int maximumPaneButtonCount = freeBarButtonSpace / paneButtonHeight;
 						
@@ -621,8 +621,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					navigationPane.SetButtonLocation(NavigationPaneButtonLocation.Bar);
 
 					// Remove the button from the overflow pane
-					if (((ILogicalTreeNode)menuBarButtons).Children.Contains(navigationPane.GetButton()))
-						((ILogicalTreeNode)menuBarButtons).Children.Remove(navigationPane.GetButton());
+					if (((ILogicalTreeNode)overflowArea).Children.Contains(navigationPane.GetButton()))
+						((ILogicalTreeNode)overflowArea).Children.Remove(navigationPane.GetButton());
 
 					// Add the correct button
 					if (((ILogicalTreeNode)barButtons).Children.IndexOf(navigationPane.GetButton()) != visibleNavigationPanes) {
@@ -647,7 +647,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 			// Configure the overflow buttons
 			int freeOverflowButtonSpace = size.Width - RendererResolved.NavigationBarOverflowMenuButtonWidth;
-			int maximumOverflowButtonCount = freeOverflowButtonSpace / overflowButtonHeight;
+			int maximumOverflowButtonCount = freeOverflowButtonSpace / overflowButtonWidth;
 			int visibleOverflowNavigationPanes = 0;
 			for (; visibleOverflowNavigationPanes < maximumOverflowButtonCount && itemCounter < navigationPanes.Count; itemCounter ++) {
 				NavigationPane navigationPane = navigationPanes[itemCounter];
@@ -661,14 +661,14 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 						((ILogicalTreeNode)barButtons).Children.Remove(navigationPane.GetButton());
 
 					// Add the correct button
-					if (((ILogicalTreeNode)menuBarButtons).Children.IndexOf(navigationPane.GetButton()) != visibleOverflowNavigationPanes) {
+					if (((ILogicalTreeNode)overflowArea).Children.IndexOf(navigationPane.GetButton()) != visibleOverflowNavigationPanes) {
 					
 						// Remove the child from the list
-						if (((ILogicalTreeNode)menuBarButtons).Children.Contains(navigationPane.GetButton()))
-							((ILogicalTreeNode)menuBarButtons).Children.Remove(navigationPane.GetButton());
+						if (((ILogicalTreeNode)overflowArea).Children.Contains(navigationPane.GetButton()))
+							((ILogicalTreeNode)overflowArea).Children.Remove(navigationPane.GetButton());
 
-						((ILogicalTreeNode)menuBarButtons).Children.Insert(visibleOverflowNavigationPanes, navigationPane.GetButton());
-						((IUIElement)menuBarButtons).Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
+						((ILogicalTreeNode)overflowArea).Children.Insert(visibleOverflowNavigationPanes, navigationPane.GetButton());
+						((IUIElement)overflowArea).Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
 					}
 						
 					visibleOverflowNavigationPanes ++;
@@ -679,7 +679,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			}
 			
 			// Measure the overflow buttons
-			menuBarButtons.Measure(g, size);
+			overflowArea.Measure(g, size);
 
 			// Move the menu buttons
 			for (; itemCounter < navigationPanes.Count; itemCounter ++) {
@@ -692,8 +692,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					// Remove the button from the bar and overflow panes
 					if (((ILogicalTreeNode)barButtons).Children.Contains(navigationPane.GetButton()))
 						((ILogicalTreeNode)barButtons).Children.Remove(navigationPane.GetButton());
-					if (((ILogicalTreeNode)menuBarButtons).Children.Contains(navigationPane.GetButton()))
-						((ILogicalTreeNode)menuBarButtons).Children.Remove(navigationPane.GetButton());
+					if (((ILogicalTreeNode)overflowArea).Children.Contains(navigationPane.GetButton()))
+						((ILogicalTreeNode)overflowArea).Children.Remove(navigationPane.GetButton());
 				}
 				else
 					navigationPane.SetButtonLocation(NavigationPaneButtonLocation.None);
@@ -737,7 +737,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				currentToolTip = null;
 			}
 			else if (toolTip.Active) {
-				IUIElement hitTestToolTipElement = ((IUIElement)menuBarButtons).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
+				IUIElement hitTestToolTipElement = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
 				if (hitTestToolTipElement != null) {
 					if (hitTestToolTipElement != currentToolTip) {
 						if (hitTestToolTipElement is NavigationBarOverflowMenuButton) {
@@ -766,7 +766,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				// don't do any hit testing at design time
 				if ( !DesignMode ) { 
 					currentToolTip = null;
-					IUIElement hitTestToolTipElement = ((IUIElement)menuBarButtons).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
+					IUIElement hitTestToolTipElement = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
 					if (hitTestToolTipElement != null) {
 						if (hitTestToolTipElement is NavigationBarOverflowMenuButton) {
 							toolTip.SetToolTip(this, AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒸᓟᓎᓛᓏᓕᓘᓠᒶᓎᓗᓞᒫᓞᓝᓝᓘᓗᓈᒽᓘᓘᓕᒽᓒᓙᒽᓎᓡᓝ")));
