@@ -13,7 +13,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 	private Button btnOK;
 	private Button btnCancel;
 	private Button btnMoveDown;
-	private Button btnShowAll;
+	private Button btnReset;
 	private Button btnMoveUp;
 
 	private NavigationBar navigationBar;
@@ -37,7 +37,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		this.btnCancel.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒰᓎᓗᓎᓛᓊᓕᓈᒬᓊᓗᓌᓎᓕᒫᓞᓝᓝᓘᓗᓈᒽᓎᓡᓝ"));
 		this.btnMoveUp.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒶᓘᓟᓎᒾᓙᒫᓞᓝᓝᓘᓗᓈᒽᓎᓡᓝ"));
 		this.btnMoveDown.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒶᓘᓟᓎᒭᓘᓠᓗᒫᓞᓝᓝᓘᓗᓈᒽᓎᓡᓝ"));
-		this.btnShowAll.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒻᓎᓜᓎᓝᒫᓞᓝᓝᓘᓗᓈᒽᓎᓡᓝ"));
+		this.btnReset.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒻᓎᓜᓎᓝᒫᓞᓝᓝᓘᓗᓈᒽᓎᓡᓝ"));
 	}
 
 	#region InitializeComponent
@@ -49,7 +49,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		this.btnCancel = new System.Windows.Forms.Button();
 		this.btnMoveDown = new System.Windows.Forms.Button();
 		this.btnMoveUp = new System.Windows.Forms.Button();
-		this.btnShowAll = new System.Windows.Forms.Button();
+		this.btnReset = new System.Windows.Forms.Button();
 		this.SuspendLayout();
 		// 
 		// lblPanes
@@ -114,15 +114,15 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		this.btnMoveUp.Text = StringShifter.ShiftCharacters("ᒶᓘᓟᓎᒉᒏᒾᓙ");
 		this.btnMoveUp.Click += new System.EventHandler(this.btnMoveUp_Click);
 		// 
-		// btnShowAll
+		// btnReset
 		// 
-		this.btnShowAll.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Right)));
-		this.btnShowAll.FlatStyle = System.Windows.Forms.FlatStyle.System;
-		this.btnShowAll.Location = new System.Drawing.Point(240, 112);
-		this.btnShowAll.Name = StringShifter.ShiftCharacters("ᓛᓎᓜᓎᓝᒫᓞᓝᓝᓘᓗ");
-		this.btnShowAll.TabIndex = 4;
-		this.btnShowAll.Text = StringShifter.ShiftCharacters("ᒏᒻᓎᓜᓎᓝ");
-		this.btnShowAll.Click += new System.EventHandler(this.btnShowAll_Click);
+		this.btnReset.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Right)));
+		this.btnReset.FlatStyle = System.Windows.Forms.FlatStyle.System;
+		this.btnReset.Location = new System.Drawing.Point(240, 112);
+		this.btnReset.Name = StringShifter.ShiftCharacters("ᓛᓎᓜᓎᓝᒫᓞᓝᓝᓘᓗ");
+		this.btnReset.TabIndex = 4;
+		this.btnReset.Text = StringShifter.ShiftCharacters("ᒏᒻᓎᓜᓎᓝ");
+		this.btnReset.Click += new System.EventHandler(this.btnReset_Click);
 		// 
 		// NavigationPaneOrderForm
 		// 
@@ -131,7 +131,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		this.CancelButton = this.btnCancel;
 		this.ClientSize = new System.Drawing.Size(322, 200);
 		this.Controls.AddRange(new System.Windows.Forms.Control[] {
-																	  this.btnShowAll,
+																	  this.btnReset,
 																	  this.btnMoveDown,
 																	  this.btnMoveUp,
 																	  this.btnCancel,
@@ -197,7 +197,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		btnMoveUp.Enabled = (dlbPanes.SelectedIndex != -1) && (dlbPanes.SelectedIndex > 0);
 	}
 
-	private void btnShowAll_Click(object sender, System.EventArgs e) {
+	private void btnReset_Click(object sender, System.EventArgs e) {
 		// Sort the items
 		ArrayList panes = new ArrayList();
 		panes.AddRange(this.navigationBar.Panes);

@@ -106,10 +106,10 @@ public class NavigationBarJobTests {
 			Assert.Same(bar.Panes[1], bar.SelectedPane);
 			Assert.True(bar.Panes[1].Visible);
 
-			// Show All restores the default visibility
+			// Reset restores the default visibility
 			Later(form, delegate {
 				Form dialog = OpenForm<NavigationPaneOrderForm>();
-				((Button)Field(dialog, "btnShowAll")).PerformClick();
+				((Button)Field(dialog, "btnReset")).PerformClick();
 				((Button)Field(dialog, "btnOK")).PerformClick();
 			});
 			bar.ShowNavigationBarOptionsForm(form);
