@@ -116,7 +116,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <param name="sender">The source of the event.</param>
 		/// <param name="e">An <see cref="EventArgs"/> containing event data.</param>
-		private void OnDocumentChanged(object sender, EventArgs e) {
+		private void OnBackgroundFillPropertyChanged(object sender, EventArgs e) {
 			if (NavigationBar != null)
 				NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
 		}
@@ -200,10 +200,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					return;
 				
 				if (this.backgroundFill != null)
-					this.backgroundFill.PropertyChanged -= new EventHandler(this.OnDocumentChanged);
+					this.backgroundFill.PropertyChanged -= new EventHandler(this.OnBackgroundFillPropertyChanged);
 				this.backgroundFill = value;
 				if (this.backgroundFill != null)
-					this.backgroundFill.PropertyChanged += new EventHandler(this.OnDocumentChanged);
+					this.backgroundFill.PropertyChanged += new EventHandler(this.OnBackgroundFillPropertyChanged);
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
@@ -244,10 +244,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					return;
 				
 				if (this.buttonBackgroundFill != null)
-					this.buttonBackgroundFill.PropertyChanged -= new EventHandler(this.OnDocumentChanged);
+					this.buttonBackgroundFill.PropertyChanged -= new EventHandler(this.OnBackgroundFillPropertyChanged);
 				this.buttonBackgroundFill = value;
 				if (this.buttonBackgroundFill != null)
-					this.buttonBackgroundFill.PropertyChanged += new EventHandler(this.OnDocumentChanged);
+					this.buttonBackgroundFill.PropertyChanged += new EventHandler(this.OnBackgroundFillPropertyChanged);
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
@@ -405,10 +405,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					return;
 				
 				if (this.buttonHotBackgroundFill != null)
-					this.buttonHotBackgroundFill.PropertyChanged -= new EventHandler(this.OnDocumentChanged);
+					this.buttonHotBackgroundFill.PropertyChanged -= new EventHandler(this.OnBackgroundFillPropertyChanged);
 				this.buttonHotBackgroundFill = value;
 				if (this.buttonHotBackgroundFill != null)
-					this.buttonHotBackgroundFill.PropertyChanged += new EventHandler(this.OnDocumentChanged);
+					this.buttonHotBackgroundFill.PropertyChanged += new EventHandler(this.OnBackgroundFillPropertyChanged);
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
@@ -449,10 +449,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					return;
 				
 				if (this.buttonHotPressedBackgroundFill != null)
-					this.buttonHotPressedBackgroundFill.PropertyChanged -= new EventHandler(this.OnDocumentChanged);
+					this.buttonHotPressedBackgroundFill.PropertyChanged -= new EventHandler(this.OnBackgroundFillPropertyChanged);
 				this.buttonHotPressedBackgroundFill = value;
 				if (this.buttonHotPressedBackgroundFill != null)
-					this.buttonHotPressedBackgroundFill.PropertyChanged += new EventHandler(this.OnDocumentChanged);
+					this.buttonHotPressedBackgroundFill.PropertyChanged += new EventHandler(this.OnBackgroundFillPropertyChanged);
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
@@ -493,10 +493,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					return;
 				
 				if (this.buttonPressedBackgroundFill != null)
-					this.buttonPressedBackgroundFill.PropertyChanged -= new EventHandler(this.OnDocumentChanged);
+					this.buttonPressedBackgroundFill.PropertyChanged -= new EventHandler(this.OnBackgroundFillPropertyChanged);
 				this.buttonPressedBackgroundFill = value;
 				if (this.buttonPressedBackgroundFill != null)
-					this.buttonPressedBackgroundFill.PropertyChanged += new EventHandler(this.OnDocumentChanged);
+					this.buttonPressedBackgroundFill.PropertyChanged += new EventHandler(this.OnBackgroundFillPropertyChanged);
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnFontChanged);
@@ -600,9 +600,9 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				return this.LargeImage;
 			
 			if (this.ImageIndex > -1) {
-				ImageList lColl = ((IImageListProvider)this).GetImageList(this, "LargeImageList");
-				if ((lColl != null) && (this.ImageIndex < lColl.Images.Count))
-					return lColl.Images[this.ImageIndex];
+				ImageList imageList = ((IImageListProvider)this).GetImageList(this, "LargeImageList");
+				if ((imageList != null) && (this.ImageIndex < imageList.Images.Count))
+					return imageList.Images[this.ImageIndex];
 			}
 
 			return null;
@@ -617,9 +617,9 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				return this.SmallImage;
 			
 			if (this.ImageIndex > -1) {
-				ImageList lColl = ((IImageListProvider)this).GetImageList(this, "SmallImageList");
-				if ((lColl != null) && (this.ImageIndex < lColl.Images.Count))
-					return lColl.Images[this.ImageIndex];
+				ImageList imageList = ((IImageListProvider)this).GetImageList(this, "SmallImageList");
+				if ((imageList != null) && (this.ImageIndex < imageList.Images.Count))
+					return imageList.Images[this.ImageIndex];
 			}
 
 			return null;

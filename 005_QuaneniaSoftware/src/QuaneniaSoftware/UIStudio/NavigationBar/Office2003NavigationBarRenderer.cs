@@ -56,9 +56,9 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		}
 
 		/// <summary>
-		/// Called when properties of a decoration border are changed.
+		/// Called when properties of a border or a background fill are changed.
 		/// </summary>
-		private void OnBorder_PropertyChanged(object sender, System.EventArgs e) {
+		private void OnBorderOrFill_PropertyChanged(object sender, System.EventArgs e) {
 			OnPropertyChanged(e);
 		}
 
@@ -156,51 +156,51 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 			if (disposing) {
 				if (this.headerBorder != null) {
-					this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerBorder = null;
 				}
 				if (this.headerHeaderBackgroundFill != null) {
-					this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerHeaderBackgroundFill = null;
 				}
 				if (this.headerPanelBackgroundFill != null) {
-					this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerPanelBackgroundFill = null;
 				}
 				if (this.headerSplitterBackgroundFill != null) {
-					this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerSplitterBackgroundFill = null;
 				}
 				if (this.headerSplitterDecorationBackBackgroundFill != null) {
-					this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerSplitterDecorationBackBackgroundFill = null;
 				}
 				if (this.headerSplitterDecorationForeBackgroundFill != null) {
-					this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerSplitterDecorationForeBackgroundFill = null;
 				}
 				if (this.headerSubHeaderBackgroundFill != null) {
-					this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.headerSubHeaderBackgroundFill = null;
 				}
 				if (this.paneBackgroundFill != null) {
-					this.paneBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.paneBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.paneBackgroundFill = null;
 				}
 				if (this.paneButtonBackgroundFill != null) {
-					this.paneButtonBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.paneButtonBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.paneButtonBackgroundFill = null;
 				}
 				if (this.paneButtonHotBackgroundFill != null) {
-					this.paneButtonHotBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.paneButtonHotBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.paneButtonHotBackgroundFill = null;
 				}
 				if (this.paneButtonHotPressedBackgroundFill != null) {
-					this.paneButtonHotPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.paneButtonHotPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.paneButtonHotPressedBackgroundFill = null;
 				}
 				if (this.paneButtonPressedBackgroundFill != null) {
-					this.paneButtonPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+					this.paneButtonPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 					this.paneButtonPressedBackgroundFill = null;
 				}
 			}
@@ -556,13 +556,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerBorder == value) return;
 
 				// Detach event
-				if (this.headerBorder != null) this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerBorder != null) this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerBorder = value;
 
 				// Attach event
-				if (this.headerBorder != null) this.headerBorder.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerBorder != null) this.headerBorder.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -597,13 +597,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerHeaderBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerHeaderBackgroundFill = value;
 
 				// Attach event
-				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -740,13 +740,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerPanelBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerPanelBackgroundFill = value;
 
 				// Attach event
-				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -781,13 +781,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerSplitterBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerSplitterBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -832,13 +832,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerSplitterDecorationBackBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerSplitterDecorationBackBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -873,13 +873,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerSplitterDecorationForeBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerSplitterDecorationForeBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -914,13 +914,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.headerSubHeaderBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.headerSubHeaderBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -1057,13 +1057,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.paneBackgroundFill == value) return;
 
 				// Detach event
-				if (this.paneBackgroundFill != null) this.paneBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneBackgroundFill != null) this.paneBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.paneBackgroundFill = value;
 
 				// Attach event
-				if (this.paneBackgroundFill != null) this.paneBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneBackgroundFill != null) this.paneBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -1098,13 +1098,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.paneButtonBackgroundFill == value) return;
 
 				// Detach event
-				if (this.paneButtonBackgroundFill != null) this.paneButtonBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonBackgroundFill != null) this.paneButtonBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.paneButtonBackgroundFill = value;
 
 				// Attach event
-				if (this.paneButtonBackgroundFill != null) this.paneButtonBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonBackgroundFill != null) this.paneButtonBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -1241,13 +1241,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.paneButtonHotBackgroundFill == value) return;
 
 				// Detach event
-				if (this.paneButtonHotBackgroundFill != null) this.paneButtonHotBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonHotBackgroundFill != null) this.paneButtonHotBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.paneButtonHotBackgroundFill = value;
 
 				// Attach event
-				if (this.paneButtonHotBackgroundFill != null) this.paneButtonHotBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonHotBackgroundFill != null) this.paneButtonHotBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -1292,13 +1292,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.paneButtonHotPressedBackgroundFill == value) return;
 
 				// Detach event
-				if (this.paneButtonHotPressedBackgroundFill != null) this.paneButtonHotPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonHotPressedBackgroundFill != null) this.paneButtonHotPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.paneButtonHotPressedBackgroundFill = value;
 
 				// Attach event
-				if (this.paneButtonHotPressedBackgroundFill != null) this.paneButtonHotPressedBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonHotPressedBackgroundFill != null) this.paneButtonHotPressedBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -1343,13 +1343,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				if (this.paneButtonPressedBackgroundFill == value) return;
 
 				// Detach event
-				if (this.paneButtonPressedBackgroundFill != null) this.paneButtonPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonPressedBackgroundFill != null) this.paneButtonPressedBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
 				this.paneButtonPressedBackgroundFill = value;
 
 				// Attach event
-				if (this.paneButtonPressedBackgroundFill != null) this.paneButtonPressedBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorder_PropertyChanged);
+				if (this.paneButtonPressedBackgroundFill != null) this.paneButtonPressedBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
