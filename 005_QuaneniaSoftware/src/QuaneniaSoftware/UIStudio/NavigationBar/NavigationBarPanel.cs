@@ -54,7 +54,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 		}
 
-		private void OnRendererPropertyChanged(object e, EventArgs g) {
+		private void OnRendererPropertyChanged(object sender, EventArgs e) {
 			this.Invalidate(InvalidationLevels.Measure | InvalidationLevels.Arrange, InvalidationTypes.All);
 		}
 

@@ -49,8 +49,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			this.ResetAll(true);
 		}
 
-		private void OnUserPreferenceChanged(object e, Microsoft.Win32.UserPreferenceChangedEventArgs g) {
-			if ((this.resetAllPropertiesOnSystemColorChange) && (g.Category == Microsoft.Win32.UserPreferenceCategory.Color)) {
+		private void OnUserPreferenceChanged(object sender, Microsoft.Win32.UserPreferenceChangedEventArgs e) {
+			if ((this.resetAllPropertiesOnSystemColorChange) && (e.Category == Microsoft.Win32.UserPreferenceCategory.Color)) {
 				this.ResetAll(true);
 			}
 		}
