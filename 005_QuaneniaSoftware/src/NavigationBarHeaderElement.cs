@@ -13,7 +13,7 @@ internal class NavigationBarHeaderElement : UIElement {
 	/// </summary>
 	public NavigationBarHeaderElement() {
 		// Default to hidden to avoid clip region errors on Win9x
-		((IUIElement)this).Visibility = Visibility.Hidden;
+		this.Visibility = Visibility.Hidden;
 	}
 	
 	/// <summary>

@@ -25,7 +25,7 @@ internal class NavigationPaneButtonPanel : UIElement {
 		protected override void ArrangeCore() {
 			// Arrange each individual child
 			int y = this.Bounds.Top;
-			foreach (QuaneniaSoftware.UIStudio.NavigationBar.NavigationPaneButton lChild in (IEnumerable)((ILogicalTreeNode)this).Children) {
+			foreach (QuaneniaSoftware.UIStudio.NavigationBar.NavigationPaneButton lChild in ((ILogicalTreeNode)this).Children) {
 				if (lChild.NavigationPane.Active) {
 					lChild.Arrange(new Rectangle(this.Bounds.Left, y, this.Bounds.Width, lChild.DesiredSize.Height));
 					y += lChild.DesiredSize.Height;
@@ -55,7 +55,7 @@ internal class NavigationPaneButtonPanel : UIElement {
 		/// <returns>The desired size.</returns>
 		protected override Size MeasureCore(Graphics g, Size availableSize) {
 			// Loop thru each child and find out how much space it needs
-			foreach (QuaneniaSoftware.UIStudio.NavigationBar.NavigationPaneButton lElement in (IEnumerable)((ILogicalTreeNode)this).Children) {
+			foreach (QuaneniaSoftware.UIStudio.NavigationBar.NavigationPaneButton lElement in ((ILogicalTreeNode)this).Children) {
 				lElement.Measure(g, new Size(availableSize.Width, GetNavigationBar().RendererResolved.NavigationPaneButtonHeight));
 			}
 			return availableSize;

@@ -218,7 +218,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					ownerDrawContextMenu.MenuItems.Add(ownerDrawMenuItem);
 				
 					// Show the context menu
-					((ContextMenu)ownerDrawContextMenu).Show(this, e.NavigationPane.RectangleToClient(e.Bounds).Location);
+					ownerDrawContextMenu.Show(this, e.NavigationPane.RectangleToClient(e.Bounds).Location);
 					break;
 				}
 
@@ -309,7 +309,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					
 					// Show the context menu
 					overflowContextMenu = ownerDrawContextMenu;
-					((ContextMenu)ownerDrawContextMenu).Show(this, PointToClient(new Point(e.Bounds.Right, e.Bounds.Top + (e.Bounds.Height / 2))));
+					ownerDrawContextMenu.Show(this, PointToClient(new Point(e.Bounds.Right, e.Bounds.Top + (e.Bounds.Height / 2))));
 					break;
 				}
 				
@@ -362,7 +362,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 			// Set the new selected pane
 			selectedPane = navigationPane;
-			((IUIElement)header).Visibility = selectedPane != null ? Visibility.Visible : Visibility.Hidden;
+			header.Visibility = selectedPane != null ? Visibility.Visible : Visibility.Hidden;
 			if (selectedPane != null) {
 				selectedPane.Visible = false;
 				selectedPane.Dock = DockStyle.None;
@@ -497,14 +497,14 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				return null;
 
 			// Check bars
-			PointHitTestResult result = ((IUIElement)barButtons).HitTest(new PointHitTestParameters(point));
+			PointHitTestResult result = barButtons.HitTest(new PointHitTestParameters(point));
 			if (result.Element != null) {
 				if (result.Element is NavigationPaneButton)
 					return ((NavigationPaneButton)result.Element).NavigationPane;
 			}
 			else {
 				// Check overflow menu
-				result = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(point));
+				result = overflowArea.HitTest(new PointHitTestParameters(point));
 				if (result.Element != null) {
 					if (result.Element is NavigationPaneButton)
 						return ((NavigationPaneButton)result.Element).NavigationPane;
@@ -632,7 +632,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 							((ILogicalTreeNode)barButtons).Children.Remove(navigationPane.GetButton());
 
 						((ILogicalTreeNode)barButtons).Children.Insert(visibleNavigationPanes, navigationPane.GetButton());
-					((IUIElement)barButtons).Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
+					barButtons.Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
 					}
 					
 					visibleNavigationPanes ++;
@@ -668,7 +668,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 							((ILogicalTreeNode)overflowArea).Children.Remove(navigationPane.GetButton());
 
 						((ILogicalTreeNode)overflowArea).Children.Insert(visibleOverflowNavigationPanes, navigationPane.GetButton());
-						((IUIElement)overflowArea).Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
+						overflowArea.Invalidate(InvalidationLevels.Default, InvalidationTypes.Property | InvalidationTypes.GeneratedChildren);
 					}
 						
 					visibleOverflowNavigationPanes ++;
@@ -737,7 +737,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				currentToolTip = null;
 			}
 			else if (toolTip.Active) {
-				IUIElement hitTestToolTipElement = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
+				IUIElement hitTestToolTipElement = overflowArea.HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
 				if (hitTestToolTipElement != null) {
 					if (hitTestToolTipElement != currentToolTip) {
 						if (hitTestToolTipElement is NavigationBarOverflowMenuButton) {
@@ -766,7 +766,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				// don't do any hit testing at design time
 				if ( !DesignMode ) { 
 					currentToolTip = null;
-					IUIElement hitTestToolTipElement = ((IUIElement)overflowArea).HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
+					IUIElement hitTestToolTipElement = overflowArea.HitTest(new PointHitTestParameters(new Point(e.X, e.Y))).Element;
 					if (hitTestToolTipElement != null) {
 						if (hitTestToolTipElement is NavigationBarOverflowMenuButton) {
 							toolTip.SetToolTip(this, AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᓈᒸᓟᓎᓛᓏᓕᓘᓠᒶᓎᓗᓞᒫᓞᓝᓝᓘᓗᓈᒽᓘᓘᓕᒽᓒᓙᒽᓎᓡᓝ")));

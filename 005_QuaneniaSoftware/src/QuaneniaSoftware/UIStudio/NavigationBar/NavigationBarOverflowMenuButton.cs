@@ -42,10 +42,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		public QuaneniaSoftware.WinUICore.UIElementDrawState GetDrawState() {
 			UIElementDrawState state = UIElementDrawState.Normal;
 			
-			if (((IInputElement)this).IsMouseDirectlyOver)
+			if (this.IsMouseDirectlyOver)
 				state |= UIElementDrawState.Hot;			
 			
-			if (((IInputElement)this).IsMouseCaptured)
+			if (this.IsMouseCaptured)
 				state |= UIElementDrawState.Pressed;
 			
 			return state;

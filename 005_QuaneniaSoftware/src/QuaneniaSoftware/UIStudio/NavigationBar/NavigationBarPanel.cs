@@ -262,7 +262,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			set {
 				if (this.style == value) return;
 				this.style = value;
-				((IUIElement)headerContainer).Visibility = (this.style != NavigationBarPanelStyle.Normal ? Visibility.Visible : Visibility.Collapsed);
+				headerContainer.Visibility = (this.style != NavigationBarPanelStyle.Normal ? Visibility.Visible : Visibility.Collapsed);
 				this.Invalidate(InvalidationLevels.Measure | InvalidationLevels.Arrange, InvalidationTypes.All);
 			}
 		}

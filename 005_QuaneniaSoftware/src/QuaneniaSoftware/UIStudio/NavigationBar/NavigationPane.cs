@@ -147,17 +147,17 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		]
 		public bool Active {
 			get {
-				return (((IUIElement)button).Visibility == QuaneniaSoftware.WinUICore.Visibility.Visible);
+				return (button.Visibility == QuaneniaSoftware.WinUICore.Visibility.Visible);
 			}
 			set {
-				bool oldValue = (((IUIElement)button).Visibility == QuaneniaSoftware.WinUICore.Visibility.Visible);
+				bool oldValue = (button.Visibility == QuaneniaSoftware.WinUICore.Visibility.Visible);
 				if (oldValue == value)
 					return;
 				
 				if (value)
-					((IUIElement)button).Visibility = QuaneniaSoftware.WinUICore.Visibility.Visible;
+					button.Visibility = QuaneniaSoftware.WinUICore.Visibility.Visible;
 				else
-					((IUIElement)button).Visibility = QuaneniaSoftware.WinUICore.Visibility.Collapsed;
+					button.Visibility = QuaneniaSoftware.WinUICore.Visibility.Collapsed;
 				
 				if (NavigationBar != null)
 					NavigationBar.Invalidate(InvalidationLevels.Overlays | InvalidationLevels.Layout, InvalidationTypes.OnVisibleChanged | InvalidationTypes.OnFullInvalidation);

@@ -54,11 +54,11 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			}
 			
 			// Hot state
-			if (((IInputElement)this).IsMouseDirectlyOver)
+			if (this.IsMouseDirectlyOver)
 				drawState |= UIElementDrawState.Hot;
 		
 			// Pressed state
-			if (((IInputElement)this).IsMouseCaptured)
+			if (this.IsMouseCaptured)
 				drawState |= UIElementDrawState.Pressed;
 			
 			return drawState;

@@ -425,8 +425,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			bounds = new System.Drawing.Rectangle(bounds.Left, bounds.Top + 1, bounds.Width, bounds.Height - 1);
 
 			// Perform custom drawing
-			if ((int)(state & UIElementDrawState.Selected) == (int)(UIElementDrawState.Selected)) {
-				if ((int)(state & UIElementDrawState.Hot) == (int)UIElementDrawState.Hot) {
+			if ((state & UIElementDrawState.Selected) == UIElementDrawState.Selected) {
+				if ((state & UIElementDrawState.Hot) == UIElementDrawState.Hot) {
 					// Draw hot selected
 					if (button.NavigationPane.ButtonHotPressedBackgroundFill != null)
 						button.NavigationPane.ButtonHotPressedBackgroundFill.Draw(e.Graphics, bounds);
@@ -442,7 +442,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				}
 			}
 			else {
-				if ((int)(state & UIElementDrawState.Hot) == (int)UIElementDrawState.Hot) {
+				if ((state & UIElementDrawState.Hot) == UIElementDrawState.Hot) {
 					if ((state & UIElementDrawState.Pressed) == UIElementDrawState.Pressed) {
 						// Draw hot pressed
 						if (button.NavigationPane.ButtonHotPressedBackgroundFill != null)
