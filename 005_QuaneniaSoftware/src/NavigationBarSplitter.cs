@@ -41,10 +41,7 @@ internal class NavigationBarSplitter : UIElement {
 	/// <returns>A <see cref="Size"/> representing the desired size of this element.</returns>
 	/// <remarks>This method should be overridden by derived classes.</remarks>
 	protected override Size MeasureCore(Graphics g, Size availableSize) {
-		// Resolve the renderer
-		INavigationBarRenderer rendererResolved = this.GetNavigationBar().RendererResolved;
-
-		return new Size(availableSize.Width, rendererResolved.NavigationBarSplitterHeight);
+		return new Size(availableSize.Width, this.GetNavigationBar().RendererResolved.NavigationBarSplitterHeight);
 	}
 
 	public NavigationBar GetNavigationBar() {

@@ -207,8 +207,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		dlbPanes.Items.Clear();
 
 		// Add the items
-		object[] obs = panes.ToArray();
-		dlbPanes.Items.AddRange(obs);
+		dlbPanes.Items.AddRange(panes.ToArray());
 
 		// Check the default items
 		for (int i=0;i<dlbPanes.Items.Count;i++) {

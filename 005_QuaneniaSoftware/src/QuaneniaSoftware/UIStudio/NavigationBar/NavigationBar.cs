@@ -205,8 +205,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				return;
 			
 			// For a child pane
-			NavigationBarContextMenuSource source = e.Source;
-			switch (source) {
+			switch (e.Source) {
 				// Show the context menu for a navigation pane button
 				case NavigationBarContextMenuSource.NavigationPaneButton: {
 					OwnerDrawContextMenu ownerDrawContextMenu = new OwnerDrawContextMenu();

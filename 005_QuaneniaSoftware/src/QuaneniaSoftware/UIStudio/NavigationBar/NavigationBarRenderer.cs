@@ -367,7 +367,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be serialized; otherwise, false.</returns>
 		public virtual bool ShouldSerializeResetAllPropertiesOnSystemColorChange() {
-			return (this.ResetAllPropertiesOnSystemColorChange != true);
+			return !this.ResetAllPropertiesOnSystemColorChange;
 		}
 
 	}

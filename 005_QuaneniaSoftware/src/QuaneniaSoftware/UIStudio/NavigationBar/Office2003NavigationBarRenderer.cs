@@ -1424,8 +1424,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <returns>true if the property should be serialized; otherwise, false.</returns>
 		public override bool ShouldSerializeResetAllPropertiesOnSystemColorChange() {
-			bool defaultVal = true;
-			return (this.ResetAllPropertiesOnSystemColorChange != defaultVal);
+			return !this.ResetAllPropertiesOnSystemColorChange;
 		}
 	}
 }
