@@ -1,5 +1,4 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using QuaneniaSoftware.UIStudio.NavigationBar;
 using QuaneniaSoftware.WinUICore;
@@ -50,7 +49,6 @@ internal class NavigationBarControlCollection : Control.ControlCollection {
 	/// <summary>
 	/// Returns the owner.
 	/// </summary>
-	[SpecialName]
 	public NavigationBar GetNavigationBar() {
 		return this.navigationBar;
 	}

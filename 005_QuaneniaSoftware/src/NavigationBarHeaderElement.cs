@@ -1,6 +1,5 @@
 using System;
 using System.Drawing;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using QuaneniaSoftware.ComponentModel;
 using QuaneniaSoftware.UIStudio.NavigationBar;
@@ -36,7 +35,6 @@ internal class NavigationBarHeaderElement : UIElement {
 	/// <summary>
 	/// Returns the owner navigation bar, if any.
 	/// </summary>
-	[SpecialName]
 	public NavigationBar GetNavigationBar() {
 		return ((ILogicalTreeNode)this).Parent as NavigationBar;
 	}
@@ -44,7 +42,6 @@ internal class NavigationBarHeaderElement : UIElement {
 	/// <summary>
 	/// Returns the owner panel, if any.
 	/// </summary>
-	[SpecialName]
 	public NavigationBarPanel GetNavigationBarPanel() {
 		return ((ILogicalTreeNode)this).Parent as NavigationBarPanel;
 	}

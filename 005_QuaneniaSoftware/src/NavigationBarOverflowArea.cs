@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.Drawing;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using QuaneniaSoftware.ComponentModel;
 using QuaneniaSoftware.UIStudio.NavigationBar;
@@ -76,7 +75,6 @@ internal class NavigationBarOverflowArea : UIElement {
 	/// <summary>
 	/// Returns the owner.
 	/// </summary>
-	[SpecialName]
 	public NavigationBar GetNavigationBar() {
 		return ((ILogicalTreeNode)this).Parent as NavigationBar;
 	}
