@@ -8,7 +8,7 @@ using System.Windows.Forms;
 using QuaneniaSoftware.UIStudio.NavigationBar;
 using Xunit;
 
-// The designers' jobs in a DesignSurface, with the forms designer's part (names, loading a form) done here
+// The designers at work in a DesignSurface, with the forms designer's part (names, loading a form) done here
 public class DesignerTests : IDisposable {
 
 	class Names : INameCreationService {

@@ -7,7 +7,7 @@ using QuaneniaSoftware.WinUICore;
 using Xunit;
 using static NavigationBarTests;
 
-public class NavigationBarJobTests {
+public class NavigationBarInteractionTests {
 
 	// Runs the action from the message loop that a dialog or a menu runs next
 	static void Later(Control control, MethodInvoker action) {
