@@ -1,5 +1,5 @@
 /// <summary>
-/// Resolves the library's shifted strings (the designers' calls included). The strings stay as they are written: nothing is decoded.
+/// Resolves the library's shifted strings. The strings stay as they are written: nothing is decoded.
 /// </summary>
 internal static class StringShifter {
 
