@@ -14,19 +14,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 	[TypeConverter(typeof(Office2003NavigationBarRendererConverter))]
 	public class Office2003NavigationBarRenderer : NavigationBarRenderer {
 
-		private Border headerBorder;
-		private BackgroundFill headerHeaderBackgroundFill;
-		private Font headerHeaderFont;
-		private Color headerHeaderForeColor;
-		private int headerHeaderPadding;
-		private BackgroundFill headerPanelBackgroundFill;
-		private BackgroundFill headerSplitterBackgroundFill;
-		private BackgroundFill headerSplitterDecorationBackBackgroundFill;
-		private BackgroundFill headerSplitterDecorationForeBackgroundFill;
-		private BackgroundFill headerSubHeaderBackgroundFill;
-		private Font headerSubHeaderFont;
-		private Color headerSubHeaderForeColor;
-		private int headerSubHeaderPadding;
+		private Border navigationBarBorder;
+		private BackgroundFill navigationBarHeaderBackgroundFill;
+		private Font navigationBarHeaderFont;
+		private Color navigationBarHeaderForeColor;
+		private int navigationBarHeaderPadding;
+		private BackgroundFill navigationBarPanelBackgroundFill;
+		private BackgroundFill navigationBarSplitterBackgroundFill;
+		private BackgroundFill navigationBarSplitterDecorationBackBackgroundFill;
+		private BackgroundFill navigationBarSplitterDecorationForeBackgroundFill;
+		private BackgroundFill navigationBarSubHeaderBackgroundFill;
+		private Font navigationBarSubHeaderFont;
+		private Color navigationBarSubHeaderForeColor;
+		private int navigationBarSubHeaderPadding;
 		private BackgroundFill paneBackgroundFill;
 		private BackgroundFill paneButtonBackgroundFill;
 		private Color paneButtonDisabledForeColor;
@@ -71,8 +71,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		private void DrawDecorationImage(PaintEventArgs e, int left, int top) {
 			// Draw a back image with a drop shadow
-			this.headerSplitterDecorationBackBackgroundFill.Draw(e.Graphics, new System.Drawing.Rectangle(left + 1, top + 1, 2, 2));
-			this.headerSplitterDecorationForeBackgroundFill.Draw(e.Graphics, new System.Drawing.Rectangle(left, top, 2, 2));
+			this.navigationBarSplitterDecorationBackBackgroundFill.Draw(e.Graphics, new System.Drawing.Rectangle(left + 1, top + 1, 2, 2));
+			this.navigationBarSplitterDecorationForeBackgroundFill.Draw(e.Graphics, new System.Drawing.Rectangle(left, top, 2, 2));
 		}
 
 		/// <summary>
@@ -155,33 +155,33 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			base.Dispose(disposing);
 
 			if (disposing) {
-				if (this.headerBorder != null) {
-					this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerBorder = null;
+				if (this.navigationBarBorder != null) {
+					this.navigationBarBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarBorder = null;
 				}
-				if (this.headerHeaderBackgroundFill != null) {
-					this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerHeaderBackgroundFill = null;
+				if (this.navigationBarHeaderBackgroundFill != null) {
+					this.navigationBarHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarHeaderBackgroundFill = null;
 				}
-				if (this.headerPanelBackgroundFill != null) {
-					this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerPanelBackgroundFill = null;
+				if (this.navigationBarPanelBackgroundFill != null) {
+					this.navigationBarPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarPanelBackgroundFill = null;
 				}
-				if (this.headerSplitterBackgroundFill != null) {
-					this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerSplitterBackgroundFill = null;
+				if (this.navigationBarSplitterBackgroundFill != null) {
+					this.navigationBarSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarSplitterBackgroundFill = null;
 				}
-				if (this.headerSplitterDecorationBackBackgroundFill != null) {
-					this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerSplitterDecorationBackBackgroundFill = null;
+				if (this.navigationBarSplitterDecorationBackBackgroundFill != null) {
+					this.navigationBarSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarSplitterDecorationBackBackgroundFill = null;
 				}
-				if (this.headerSplitterDecorationForeBackgroundFill != null) {
-					this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerSplitterDecorationForeBackgroundFill = null;
+				if (this.navigationBarSplitterDecorationForeBackgroundFill != null) {
+					this.navigationBarSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarSplitterDecorationForeBackgroundFill = null;
 				}
-				if (this.headerSubHeaderBackgroundFill != null) {
-					this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
-					this.headerSubHeaderBackgroundFill = null;
+				if (this.navigationBarSubHeaderBackgroundFill != null) {
+					this.navigationBarSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+					this.navigationBarSubHeaderBackgroundFill = null;
 				}
 				if (this.paneBackgroundFill != null) {
 					this.paneBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
@@ -214,13 +214,13 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <param name="navigationBar">The <see cref="NavigationBar"/> being drawn.</param>
 		public override void DrawNavigationBarBackground(PaintEventArgs e, System.Drawing.Rectangle bounds, NavigationBar navigationBar) {
 			// Cache values
-			int borderWidth = this.headerBorder.GetBorderWidth();
+			int borderWidth = this.navigationBarBorder.GetBorderWidth();
 
 			// Fill interior
 			e.Graphics.FillRectangle(System.Drawing.SystemBrushes.Window, bounds.Left + borderWidth, bounds.Top + borderWidth, bounds.Width - (borderWidth * 2), bounds.Height - (borderWidth * 2));
 
 			// Draw border
-			this.headerBorder.Draw(e.Graphics, bounds);
+			this.navigationBarBorder.Draw(e.Graphics, bounds);
 		}
 
 		/// <summary>
@@ -235,14 +235,14 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			StringFormat stringFormat;
 
 			// Fill background
-			this.headerHeaderBackgroundFill.Draw(e.Graphics, bounds);
+			this.navigationBarHeaderBackgroundFill.Draw(e.Graphics, bounds);
 
 			// Setup string format
 			stringFormat = DrawingHelper.GetStringFormat(StringAlignment.Near, StringAlignment.Near, StringTrimming.EllipsisCharacter, false, false);
 
 			// Draw the text
-			bounds.Inflate(-this.headerHeaderPadding - 2, -this.headerHeaderPadding);
-			DrawingHelper.DrawString(e.Graphics, navigationBar.SelectedPane.Text, this.headerHeaderFont, this.headerHeaderForeColor, bounds, stringFormat);
+			bounds.Inflate(-this.navigationBarHeaderPadding - 2, -this.navigationBarHeaderPadding);
+			DrawingHelper.DrawString(e.Graphics, navigationBar.SelectedPane.Text, this.navigationBarHeaderFont, this.navigationBarHeaderForeColor, bounds, stringFormat);
 
 			// Cleanup
 			stringFormat.Dispose();
@@ -260,14 +260,14 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					StringFormat stringFormat;
 
 					// Fill background
-					this.headerHeaderBackgroundFill.Draw(e.Graphics, bounds);
+					this.navigationBarHeaderBackgroundFill.Draw(e.Graphics, bounds);
 
 					// Setup string format
 					stringFormat = DrawingHelper.GetStringFormat(StringAlignment.Near, StringAlignment.Center, StringTrimming.EllipsisCharacter, false, false);
 
 					// Draw the text
-					bounds.Inflate(-this.headerHeaderPadding - 2, 0);
-					DrawingHelper.DrawString(e.Graphics, navigationBarPanel.Text, this.headerHeaderFont, this.headerHeaderForeColor, bounds, stringFormat);
+					bounds.Inflate(-this.navigationBarHeaderPadding - 2, 0);
+					DrawingHelper.DrawString(e.Graphics, navigationBarPanel.Text, this.navigationBarHeaderFont, this.navigationBarHeaderForeColor, bounds, stringFormat);
 
 					// Cleanup
 					stringFormat.Dispose();
@@ -276,18 +276,18 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					StringFormat stringFormat2;
 
 					// Fill background
-					this.headerSubHeaderBackgroundFill.Draw(e.Graphics, bounds);
+					this.navigationBarSubHeaderBackgroundFill.Draw(e.Graphics, bounds);
 
 					// Draw bottom border
-					this.headerBorder.Draw(e.Graphics, bounds, Sides.Bottom);
+					this.navigationBarBorder.Draw(e.Graphics, bounds, Sides.Bottom);
 
 					// Setup string format
 					stringFormat2 = DrawingHelper.GetStringFormat(StringAlignment.Near, StringAlignment.Center, StringTrimming.EllipsisCharacter, false, false);
 
 					// Draw the text
 					bounds.Height -= 1;
-					bounds.Inflate(-this.headerSubHeaderPadding - 6, 0);
-					DrawingHelper.DrawString(e.Graphics, navigationBarPanel.Text, this.headerSubHeaderFont, this.headerSubHeaderForeColor, bounds, stringFormat2);
+					bounds.Inflate(-this.navigationBarSubHeaderPadding - 6, 0);
+					DrawingHelper.DrawString(e.Graphics, navigationBarPanel.Text, this.navigationBarSubHeaderFont, this.navigationBarSubHeaderForeColor, bounds, stringFormat2);
 
 					// Cleanup
 					stringFormat2.Dispose();
@@ -308,7 +308,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <param name="navigationBar">The <see cref="NavigationBar"/> being drawn.</param>
 		public override void DrawNavigationBarOverflowArea(PaintEventArgs e, System.Drawing.Rectangle bounds, NavigationBar navigationBar) {
 			// Draw top border
-			this.headerBorder.Draw(e.Graphics, bounds, Sides.Top);
+			this.navigationBarBorder.Draw(e.Graphics, bounds, Sides.Top);
 
 			// Move it down so the border doesn't get drawn on
 			bounds = new System.Drawing.Rectangle(bounds.Left, bounds.Top + 1, bounds.Width, bounds.Height - 1);
@@ -356,7 +356,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 					this.paneBackgroundFill.Draw(e.Graphics, bounds);
 					break;
 				case NavigationBarPanelStyle.Normal:
-					this.headerPanelBackgroundFill.Draw(e.Graphics, bounds);
+					this.navigationBarPanelBackgroundFill.Draw(e.Graphics, bounds);
 					break;
 			}
 
@@ -364,8 +364,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				case NavigationBarPanelStyle.Normal:
 				case NavigationBarPanelStyle.Header:
 					// Draw border
-					this.headerBorder.Draw(e.Graphics, bounds);
-					bounds.Offset(-this.headerBorder.GetBorderWidth(), -this.headerBorder.GetBorderWidth());
+					this.navigationBarBorder.Draw(e.Graphics, bounds);
+					bounds.Offset(-this.navigationBarBorder.GetBorderWidth(), -this.navigationBarBorder.GetBorderWidth());
 					break;
 			}
 		}
@@ -378,7 +378,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <param name="navigationBar">The <see cref="NavigationBar"/> being drawn.</param>
 		public override void DrawNavigationBarSplitter(PaintEventArgs e, System.Drawing.Rectangle bounds, NavigationBar navigationBar) {
 			// Create a solid clean look
-			this.headerSplitterBackgroundFill.Draw(e.Graphics, bounds);
+			this.navigationBarSplitterBackgroundFill.Draw(e.Graphics, bounds);
 
 			// Draw the grip decoration
 			int numberOfGrips = 9;
@@ -416,7 +416,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <param name="button">The <see cref="NavigationPaneButton"/> being drawn.</param>
 		public override void DrawNavigationPaneButton(PaintEventArgs e, System.Drawing.Rectangle bounds, NavigationPaneButton button) {
 			// Draw top border
-			this.headerBorder.Draw(e.Graphics, bounds, Sides.Top);
+			this.navigationBarBorder.Draw(e.Graphics, bounds, Sides.Top);
 
 			// Get the draw state
 			UIElementDrawState state = button.GetDrawState();
@@ -516,8 +516,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// <returns>The measured <see cref="System.Drawing.Size"/>.</returns>
 		public override System.Drawing.Size MeasureNavigationBarHeader(Graphics g, NavigationBar navigationBar) {
 			return new System.Drawing.Size(
-				navigationBar.Width - (this.headerBorder.GetBorderWidth() * 2),
-				this.headerHeaderPadding + this.headerHeaderFont.Height + this.headerHeaderPadding
+				navigationBar.Width - (this.navigationBarBorder.GetBorderWidth() * 2),
+				this.navigationBarHeaderPadding + this.navigationBarHeaderFont.Height + this.navigationBarHeaderPadding
 			);
 		}
 
@@ -533,12 +533,12 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 				case NavigationBarPanelStyle.SubHeader:
 					return new System.Drawing.Size(
 						navigationBarPanel.Width,
-						Math.Max(minimumHeight, this.headerSubHeaderPadding + this.headerSubHeaderFont.Height + this.headerSubHeaderPadding) + 1
+						Math.Max(minimumHeight, this.navigationBarSubHeaderPadding + this.navigationBarSubHeaderFont.Height + this.navigationBarSubHeaderPadding) + 1
 					);
 				default:
 					return new System.Drawing.Size(
-						navigationBarPanel.Width - (this.headerBorder.GetBorderWidth() * 2),
-						Math.Max(minimumHeight, this.headerHeaderPadding + this.headerHeaderFont.Height + this.headerHeaderPadding)
+						navigationBarPanel.Width - (this.navigationBarBorder.GetBorderWidth() * 2),
+						Math.Max(minimumHeight, this.navigationBarHeaderPadding + this.navigationBarHeaderFont.Height + this.navigationBarHeaderPadding)
 					);
 			}
 		}
@@ -550,19 +550,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Category("Appearance")]
 		[Description("The border for a navigation bar.")]
 		public Border NavigationBarBorder {
-			get { return this.headerBorder; }
+			get { return this.navigationBarBorder; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerBorder == value) return;
+				if (this.navigationBarBorder == value) return;
 
 				// Detach event
-				if (this.headerBorder != null) this.headerBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarBorder != null) this.navigationBarBorder.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerBorder = value;
+				this.navigationBarBorder = value;
 
 				// Attach event
-				if (this.headerBorder != null) this.headerBorder.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarBorder != null) this.navigationBarBorder.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -591,19 +591,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for the header of a NavigationBar.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarHeaderBackgroundFill {
-			get { return this.headerHeaderBackgroundFill; }
+			get { return this.navigationBarHeaderBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerHeaderBackgroundFill == value) return;
+				if (this.navigationBarHeaderBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarHeaderBackgroundFill != null) this.navigationBarHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerHeaderBackgroundFill = value;
+				this.navigationBarHeaderBackgroundFill = value;
 
 				// Attach event
-				if (this.headerHeaderBackgroundFill != null) this.headerHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarHeaderBackgroundFill != null) this.navigationBarHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -642,11 +642,11 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Category("Appearance")]
 		[Description("The Font to use when drawing the headers of a NavigationBar.")]
 		public virtual Font NavigationBarHeaderFont {
-			get { return this.headerHeaderFont; }
+			get { return this.navigationBarHeaderFont; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if ((this.headerHeaderFont != null) && (this.headerHeaderFont.Equals(value))) return;
-				this.headerHeaderFont = value;
+				if ((this.navigationBarHeaderFont != null) && (this.navigationBarHeaderFont.Equals(value))) return;
+				this.navigationBarHeaderFont = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
@@ -674,10 +674,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The foreground color of the header of a NavigationBar.")]
 		[Category("Appearance")]
 		public System.Drawing.Color NavigationBarHeaderForeColor {
-			get { return this.headerHeaderForeColor; }
+			get { return this.navigationBarHeaderForeColor; }
 			set {
-				if (this.headerHeaderForeColor == value) return;
-				this.headerHeaderForeColor = value;
+				if (this.navigationBarHeaderForeColor == value) return;
+				this.navigationBarHeaderForeColor = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
@@ -704,10 +704,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Category("Appearance")]
 		[Description("The padding to use when drawing the headers of a NavigationBar.")]
 		public virtual int NavigationBarHeaderPadding {
-			get { return this.headerHeaderPadding; }
+			get { return this.navigationBarHeaderPadding; }
 			set {
-				if (this.headerHeaderPadding == value) return;
-				this.headerHeaderPadding = value;
+				if (this.navigationBarHeaderPadding == value) return;
+				this.navigationBarHeaderPadding = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
@@ -734,19 +734,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for a NavigationBarPanel.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarPanelBackgroundFill {
-			get { return this.headerPanelBackgroundFill; }
+			get { return this.navigationBarPanelBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerPanelBackgroundFill == value) return;
+				if (this.navigationBarPanelBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarPanelBackgroundFill != null) this.navigationBarPanelBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerPanelBackgroundFill = value;
+				this.navigationBarPanelBackgroundFill = value;
 
 				// Attach event
-				if (this.headerPanelBackgroundFill != null) this.headerPanelBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarPanelBackgroundFill != null) this.navigationBarPanelBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -775,19 +775,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for a navigation bar splitter.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarSplitterBackgroundFill {
-			get { return this.headerSplitterBackgroundFill; }
+			get { return this.navigationBarSplitterBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerSplitterBackgroundFill == value) return;
+				if (this.navigationBarSplitterBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterBackgroundFill != null) this.navigationBarSplitterBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerSplitterBackgroundFill = value;
+				this.navigationBarSplitterBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterBackgroundFill != null) this.headerSplitterBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterBackgroundFill != null) this.navigationBarSplitterBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -826,19 +826,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for a background navigation bar splitter decoration.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarSplitterDecorationBackBackgroundFill {
-			get { return this.headerSplitterDecorationBackBackgroundFill; }
+			get { return this.navigationBarSplitterDecorationBackBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerSplitterDecorationBackBackgroundFill == value) return;
+				if (this.navigationBarSplitterDecorationBackBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterDecorationBackBackgroundFill != null) this.navigationBarSplitterDecorationBackBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerSplitterDecorationBackBackgroundFill = value;
+				this.navigationBarSplitterDecorationBackBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterDecorationBackBackgroundFill != null) this.headerSplitterDecorationBackBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterDecorationBackBackgroundFill != null) this.navigationBarSplitterDecorationBackBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -867,19 +867,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for a foreground navigation bar splitter decoration.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarSplitterDecorationForeBackgroundFill {
-			get { return this.headerSplitterDecorationForeBackgroundFill; }
+			get { return this.navigationBarSplitterDecorationForeBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerSplitterDecorationForeBackgroundFill == value) return;
+				if (this.navigationBarSplitterDecorationForeBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterDecorationForeBackgroundFill != null) this.navigationBarSplitterDecorationForeBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerSplitterDecorationForeBackgroundFill = value;
+				this.navigationBarSplitterDecorationForeBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSplitterDecorationForeBackgroundFill != null) this.headerSplitterDecorationForeBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSplitterDecorationForeBackgroundFill != null) this.navigationBarSplitterDecorationForeBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -908,19 +908,19 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The BackgroundFill for sub-headers of a NavigationBar.")]
 		[Category("Appearance")]
 		public BackgroundFill NavigationBarSubHeaderBackgroundFill {
-			get { return this.headerSubHeaderBackgroundFill; }
+			get { return this.navigationBarSubHeaderBackgroundFill; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if (this.headerSubHeaderBackgroundFill == value) return;
+				if (this.navigationBarSubHeaderBackgroundFill == value) return;
 
 				// Detach event
-				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSubHeaderBackgroundFill != null) this.navigationBarSubHeaderBackgroundFill.PropertyChanged -= new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Assign property
-				this.headerSubHeaderBackgroundFill = value;
+				this.navigationBarSubHeaderBackgroundFill = value;
 
 				// Attach event
-				if (this.headerSubHeaderBackgroundFill != null) this.headerSubHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
+				if (this.navigationBarSubHeaderBackgroundFill != null) this.navigationBarSubHeaderBackgroundFill.PropertyChanged += new System.EventHandler(this.OnBorderOrFill_PropertyChanged);
 
 				// Fire event
 				OnPropertyChanged(System.EventArgs.Empty);
@@ -959,11 +959,11 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The Font to use when drawing the sub-headers of a NavigationBar.")]
 		[Category("Appearance")]
 		public virtual Font NavigationBarSubHeaderFont {
-			get { return this.headerSubHeaderFont; }
+			get { return this.navigationBarSubHeaderFont; }
 			set {
 				if (value == null) throw new ArgumentNullException();
-				if ((this.headerSubHeaderFont != null) && (this.headerSubHeaderFont.Equals(value))) return;
-				this.headerSubHeaderFont = value;
+				if ((this.navigationBarSubHeaderFont != null) && (this.navigationBarSubHeaderFont.Equals(value))) return;
+				this.navigationBarSubHeaderFont = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
@@ -991,10 +991,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The foreground color of the headers of a NavigationBar.")]
 		[Category("Appearance")]
 		public System.Drawing.Color NavigationBarSubHeaderForeColor {
-			get { return this.headerSubHeaderForeColor; }
+			get { return this.navigationBarSubHeaderForeColor; }
 			set {
-				if (this.headerSubHeaderForeColor == value) return;
-				this.headerSubHeaderForeColor = value;
+				if (this.navigationBarSubHeaderForeColor == value) return;
+				this.navigationBarSubHeaderForeColor = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
@@ -1021,10 +1021,10 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		[Description("The padding to use when drawing the sub-headers of a NavigationBar.")]
 		[Category("Appearance")]
 		public virtual int NavigationBarSubHeaderPadding {
-			get { return this.headerSubHeaderPadding; }
+			get { return this.navigationBarSubHeaderPadding; }
 			set {
-				if (this.headerSubHeaderPadding == value) return;
-				this.headerSubHeaderPadding = value;
+				if (this.navigationBarSubHeaderPadding == value) return;
+				this.navigationBarSubHeaderPadding = value;
 				OnPropertyChanged(System.EventArgs.Empty);
 			}
 		}
