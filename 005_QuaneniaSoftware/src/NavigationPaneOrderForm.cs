@@ -29,7 +29,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		
 		this.navigationBar = navigationBar;
 
-		this._loadList();
+		this.LoadList();
 
 		this.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒽᓎᓡᓝ"));
 		this.lblPanes.Text = AssemblyInfo.Instance.Resources.GetString(StringShifter.ShiftCharacters("ᒷᓊᓟᓒᓐᓊᓝᓒᓘᓗᒫᓊᓛᒸᓙᓝᓒᓘᓗᓜᒯᓘᓛᓖᓈᒭᓒᓜᓙᓕᓊᓢᒫᓞᓝᓝᓘᓗᓜᒵᓊᓋᓎᓕᓈᒽᓎᓡᓝ"));
@@ -215,7 +215,7 @@ internal class NavigationPaneOrderForm : System.Windows.Forms.Form {
 		}
 	}
 
-	private void _loadList() {
+	private void LoadList() {
 		// Clear the list
 		dlbPanes.Items.Clear();
 

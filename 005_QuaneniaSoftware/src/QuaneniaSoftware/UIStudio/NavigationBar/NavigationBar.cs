@@ -106,17 +106,17 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		private void MenuItemOverflowedNavigationPanes_Click(object sender, EventArgs e) {
 			MenuItem	menuItem = ((MenuItem)sender);
 			int			itemIndex = menuItem.Index - (DesignMode ? 4 : 5);
-			int			tempButtonCount = 0;
+			int			menuPaneIndex = 0;
 			
 			// Go through the list of panes
 			foreach (NavigationPane navigationPane in navigationPanes) {
 				if (navigationPane.ButtonLocation == NavigationPaneButtonLocation.Menu) {
-					if (itemIndex == tempButtonCount) {
+					if (itemIndex == menuPaneIndex) {
 						SelectedPane = navigationPane;
 						break;
 					}
 
-					tempButtonCount ++;
+					menuPaneIndex ++;
 				}
 			}
 		}
@@ -331,8 +331,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 		/// </summary>
 		/// <param name="navigationPane">The <see cref="NavigationPane" /> to set as selected.</param>
 		/// <param name="isForcedChange">True if the change may not be canceled by a <see cref="SelectionChanging" /> handler; otherwise false.</param>
-		/// <param name="isForLayout">True if the pane should be selected in the designer; otherwise false.</param>
-		internal void SetSelectedPane(NavigationPane navigationPane, bool isForcedChange, bool isForLayout) {
+		/// <param name="selectInDesigner">True if the pane should be selected in the designer; otherwise false.</param>
+		internal void SetSelectedPane(NavigationPane navigationPane, bool isForcedChange, bool selectInDesigner) {
 			// Don't do anything during initialization
 			if (isInInitialization)
 				return;
@@ -378,7 +378,7 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			Invalidate();
 
 			// Set the selected  object
-			if (isForLayout && DesignMode && selectedPane != null) {
+			if (selectInDesigner && DesignMode && selectedPane != null) {
 				ISelectionService selectionService = (ISelectionService)GetService(typeof(ISelectionService));
 				if (selectionService != null)
 					selectionService.SetSelectedComponents(new object[] { selectedPane }, SelectionTypes.Replace);
