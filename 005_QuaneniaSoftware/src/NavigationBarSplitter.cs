@@ -17,7 +17,6 @@ internal class NavigationBarSplitter : UIElement {
 	/// Gets a value indicating whether the element should capture the mouse when pressed.
 	/// </summary>
 	/// <value>true if the element should capture the mouse when pressed; otherwise, false.</value>
-	/// <remarks>It is recommended that you override the get property to prevent the capture of the mouse when the NoClickCapture flag is set for this element.</remarks>
 	protected override bool CaptureMouseWhenPressed {
 		get {
 			return true;

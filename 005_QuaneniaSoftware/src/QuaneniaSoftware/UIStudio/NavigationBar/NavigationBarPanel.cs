@@ -42,8 +42,8 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 
 			this.SetStyle(ControlStyles.UserPaint, true);
 
-			// Add pane container
-			((ILogicalTreeNode)this).Children.Add(headerContainer);
+			// Add the header
+			Children.Add(headerContainer);
 
 			// Initialize renderer
 			this.Renderer = defaultRenderer;
@@ -80,12 +80,12 @@ namespace QuaneniaSoftware.UIStudio.NavigationBar {
 			switch (this.style) {
 				case NavigationBarPanelStyle.Normal:
 				case NavigationBarPanelStyle.Header: {
-					// Arrange the pane container
+					// Arrange the header
 					headerContainer.Arrange(new Rectangle(new Point(this.ClientRectangle.Left + 1, this.ClientRectangle.Top + 1), headerContainer.DesiredSize));
 					break;
 				}
 				default: {
-					// Arrange the pane container
+					// Arrange the header
 					headerContainer.Arrange(new Rectangle(new Point(this.ClientRectangle.Left, this.ClientRectangle.Top), headerContainer.DesiredSize));
 					break;
 				}
